@@ -1,0 +1,70 @@
+Imports System.Web
+
+Public Class SiteDetails
+
+    Function Title() As String
+        Dim ObjContext As HttpContext
+        Dim psData As New DataSet
+        psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
+        psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
+        Dim foundRows As DataRow() = PSData.Tables("Option").Select("Name='Title'")
+        Dim rwID As DataRow
+        Dim OutPut As String
+        For Each rwID In foundRows
+            Output = rwID("Value")
+        Next
+        If Not PSData Is Nothing Then
+            PSData.Dispose()
+            PSData = Nothing
+        End If
+        ObjContext = Nothing
+        foundRows = Nothing
+        rwID = Nothing
+        Return Output
+    End Function
+
+
+    Function Description() As String
+        Dim ObjContext As HttpContext
+        Dim psData As New DataSet
+        psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
+        psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
+        Dim foundRows As DataRow() = PSData.Tables("Option").Select("Name='Description'")
+        Dim rwID As DataRow
+        Dim OutPut As String
+        For Each rwID In foundRows
+            Output = rwID("Value")
+        Next
+        If Not PSData Is Nothing Then
+            PSData.Dispose()
+            PSData = Nothing
+        End If
+        ObjContext = Nothing
+        foundRows = Nothing
+        rwID = Nothing
+        Return Output
+    End Function
+
+
+    Function RSSLanguage() As String
+        Dim ObjContext As HttpContext
+        Dim psData As New DataSet
+        psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
+        psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
+        Dim foundRows As DataRow() = PSData.Tables("Option").Select("Name='RSSLanguage'")
+        Dim rwID As DataRow
+        Dim OutPut As String
+        For Each rwID In foundRows
+            Output = rwID("Value")
+        Next
+        If Not PSData Is Nothing Then
+            PSData.Dispose()
+            PSData = Nothing
+        End If
+        ObjContext = Nothing
+        foundRows = Nothing
+        rwID = Nothing
+        Return Output
+    End Function
+
+End Class
