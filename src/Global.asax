@@ -1,0 +1,1 @@
+<%@ Application Inherits="CalneLio.Global" Language="VB" %>
