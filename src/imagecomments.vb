@@ -49,8 +49,8 @@ Public Class ImageComments
         Dim Sum, Count As Double
         Dim Avg As Double = 0
         Dim tblTable As DataTable
-        datLayout.ReadXml(HttpContext.Current.Server.MapPath("./config/ImageComments.config"))
         datLayout.ReadXmlSchema(HttpContext.Current.Server.MapPath("./config/ImageComments.xsd"))
+        datLayout.ReadXml(HttpContext.Current.Server.MapPath("./config/ImageComments.config"))
         tblTable = datLayout.Tables("Image")
         foundRows2 = tblTable.Select("FileName='" & Replace(FileName, "'", "''") & "' AND Album='" & Replace(Album, "'", "''") & "'")
         For Each rwID2 As DataRow In foundRows2
