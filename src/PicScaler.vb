@@ -82,7 +82,7 @@ Public Class PicScaler
                         Exit Sub
                     End If
                 Else
-                    context.Response.Redirect(HttpContext.Current.Request.ApplicationPath & "/Picview.aspx" & context.Request.Url.Query.ToString)
+                    context.Response.Redirect(HttpContext.Current.Request.ApplicationPath & "/picview.aspx" & context.Request.Url.Query.ToString)
                 End If
             End If
             If Not dataUnit Is Nothing Then dataUnit.Dispose()

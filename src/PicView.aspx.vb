@@ -49,7 +49,7 @@ Partial Public Class PicView
 
         If Not Request.UrlReferrer Is Nothing Then
             If Request.UrlReferrer.AbsolutePath.ToLower = Request.ApplicationPath.ToLower + "/albumview.aspx" Then
-                HLBack.NavigateUrl = Request.UrlReferrer.Query.ToString
+                HLBack.NavigateUrl = "AlbumView.aspx" + Request.UrlReferrer.Query.ToString
                 HLBack.Text = "Return to Album at previous location"
             Else
                 HLBack.Visible = False
@@ -81,7 +81,7 @@ Partial Public Class PicView
                 ImageMain.Alt = CleanFileName
             End If
         End If
-        HLComment.NavigateUrl = "ImageComment.aspx" + Request.Url.Query.ToString
+        HLComment.NavigateUrl = "imagecomment.aspx" + Request.Url.Query.ToString
     End Sub
 
     Sub DescPrint()
