@@ -160,7 +160,7 @@ Public Class uploader
 
         If CBGenRandom.Checked = False Then
             If TxtName.Text = "" Then
-                m = Regex.Matches(File1.PostedFile.FileName.ToString, "\\[a-z_0-9\s\-!,\[\]\.]+\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
+                m = Regex.Matches("\" & File1.PostedFile.FileName.ToString, "\\[a-z_0-9\s\-!,\[\]\.]+\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
                 RVal = m(0).ToString
                 RVal = RVal.Remove(0, 1)
             Else
