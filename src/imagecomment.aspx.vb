@@ -92,7 +92,7 @@ Public Class imagecomment
             Drow(6) = (Me.TBComment.Text.ToString)
             ps_image.Tables("Image").Rows.Add(Drow)
             ps_image.AcceptChanges()
-            ps_image.WriteXml(Server.MapPath("./config/ImageComments.config"))
+            ps_image.WriteXml(Server.MapPath("./config/imagecomments.config"))
             Me.lblResult.Visible = True
             Me.lblResult.Text = "Comment recorded" & "<br />"
 
