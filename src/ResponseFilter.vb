@@ -7,7 +7,7 @@ Public Class ResponseFilter
 #Region " Member Fields"
     Private _sink As Stream
     Private _position As Long
-    Private oOutput As New System.Text.StringBuilder
+    Private _decoder As System.Text.Decoder = System.Text.Encoding.UTF8.GetDecoder()
 
 #End Region
 
@@ -97,12 +97,12 @@ Public Class ResponseFilter
 
     Public Overrides Sub Write(ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer)
 
-        Dim strBuffer As String = System.Text.UTF8Encoding.UTF8.GetString(buffer, offset, count)
+        Dim chars(_decoder.GetCharCount(buffer, offset, count) - 1) As Char
+        _decoder.GetChars(buffer, offset, count, chars, 0)
+        Dim strBuffer As String = New String(chars)
         Dim data() As Byte
 
-        oOutput.Append(strBuffer)
-
-        Dim html As String = oOutput.ToString()
+        Dim html As String = strBuffer
 
         Dim reWebTopic As New Regex("</span>", RegexOptions.IgnoreCase)
         If reWebTopic.IsMatch(html) Then

@@ -44,6 +44,20 @@ Public Class BlogTests
         Assert.DoesNotContain("Home 6 " & mark, browser.Html)
     End Sub
 
+    ' The page's output passes through a ResponseFilter for the page, the Menu and the PageFooter, and
+    ' reaches them in chunks: a long entry must come out once and whole.
+    <Fact>
+    Public Sub LongEntryIsShownOnceAndWhole()
+        Dim browser As New Browser(Site)
+        browser.SignIn()
+        Dim text = "Start" & New String("é"c, 100000) & "End"
+        Dim id = AddEntry(browser, "Long entry " & Guid.NewGuid().ToString("N"), text)
+        browser.Get("default.aspx?BlogID=" & id)
+        Assert.Equal(1, Regex.Matches(browser.Html, "Startéé").Count)
+        Assert.Contains(text, browser.Html)
+        Assert.Equal(1, Regex.Matches(browser.Html, "</html>").Count)
+    End Sub
+
     <Fact>
     Public Sub CommentsAreAddedCensoredAndPagedByTen()
         Dim browser As New Browser(Site)
