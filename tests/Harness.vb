@@ -59,8 +59,12 @@ Public Class Site
         Return Path.Combine(Folder, relative)
     End Function
 
+    Public Function Picture() As String
+        Return Path.Combine(Repo, "tests", "data", "picture.jpg")
+    End Function
+
     Public Sub AddPicture(album As String, name As String)
-        File.Copy(Path.Combine(Repo, "tests", "data", "picture.jpg"), PathOf(Path.Combine("photos", album, name)), True)
+        File.Copy(Picture(), PathOf(Path.Combine("photos", album, name)), True)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -163,6 +167,10 @@ Public Class Browser
 
     Public Function Post(ParamArray items As String()) As String
         Return Post(Pairs(items))
+    End Function
+
+    Public Function PostFile(fileField As String, fileName As String, content As Byte(), ParamArray items As String()) As String
+        Return Post(Pairs(items), fileField, fileName, content)
     End Function
 
     Public Shared Function Pairs(ParamArray items As String()) As Dictionary(Of String, String)
