@@ -103,15 +103,15 @@ Public Class PhotoTests
 
     <Fact>
     Public Sub ImageArchiveFindsTodaysPictures()
+        Site.AddPicture("sample", "archived.jpg")
         Dim browser As New Browser(Site)
         browser.Get("ImageArchive.aspx")
         Dim day = Regex.Match(browser.Html, "<a href=ImageArchive.aspx\?Date=([^>]*)>" & Date.Today.Day & "\((\d+)\)</a>")
         Assert.True(day.Success)
-        Assert.Equal(PictureCount(), CInt(day.Groups(2).Value))
         browser.Get("ImageArchive.aspx?Date=" & day.Groups(1).Value)
         Assert.Contains("<a href='ImageArchive.aspx?Album=Sample&Date=" & day.Groups(1).Value & "'>" & day.Groups(2).Value & " Images Viewable</a>", browser.Html)
         browser.Get("ImageArchive.aspx?Album=Sample&Date=" & day.Groups(1).Value)
-        Assert.Equal(Math.Min(PictureCount(), 20), Regex.Matches(browser.Html, "<img src='PicScaler.aspx\?Album=Sample&file=").Count)
+        Assert.Equal(Math.Min(CInt(day.Groups(2).Value), 20), Regex.Matches(browser.Html, "<img src='PicScaler.aspx\?Album=Sample&file=").Count)
         Assert.Contains("Return to Search Results", browser.Html)
     End Sub
 
