@@ -77,7 +77,7 @@ Public Class view
         Dim pages As Double
         Dim Path As String
 
-        If Not Request.QueryString("Page") Is Nothing Then
+        If IsNumeric(Request.QueryString("Page")) Then
             pages = Request.QueryString("Page")
             PageStart = (20 * (pages - 1))
             PageStart -= 1
@@ -127,7 +127,7 @@ Public Class view
                         Folderresult = True
                 End Select
                 If Folderresult = True Then                                         'if the extension is valid then the space to show the thumbnail is printed as well as the thumbnail image and link to fullsize image.
-                    lblAlbumThumbHTML.Text = lblAlbumThumbHTML.Text & "<a href='picview.aspx?Album=" & Request.QueryString(0).ToString & "&file=" & file_Properties.Name & "'><img src='PicScaler.aspx?Album=" & Request.QueryString(0).ToString & "&file=" & file_Properties.Name & "&res=85' alt='" & file_Properties.Name & "'></a>&nbsp"
+                    lblAlbumThumbHTML.Text = lblAlbumThumbHTML.Text & "<a href='picview.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(file_Properties.Name) & "'><img src='PicScaler.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(file_Properties.Name) & "&res=85' alt='" & Server.HtmlEncode(file_Properties.Name) & "'></a>&nbsp"
                     If Rowcount = 5 Then                                            'prints a line break every time 5 pics have been displayed to stop the page from stretching too much. 
                         lblAlbumThumbHTML.Text = lblAlbumThumbHTML.Text & "<br />"
                         Rowcount = 0
@@ -148,11 +148,11 @@ Public Class view
                 Case ".bmp"
                     PictureCount = PictureCount + 1
             End Select
-            Counter1 = Counter1 + 1                                 'increments the direcory counter             
+            Counter1 = PictureCount                                 'counts the pictures before the next file
         Next
 
         lblAlbumCount.Text = PictureCount & " Pictures"
-        lblAlbumThumbHTML.Text = lblAlbumThumbHTML.Text & SiteExtras.PrintPages(PictureCount, Request.QueryString(0).ToString, pages, "AlbumView.aspx", "")
+        lblAlbumThumbHTML.Text = lblAlbumThumbHTML.Text & SiteExtras.PrintPages(PictureCount, Request.QueryString("Album").ToString, pages, "AlbumView.aspx", "")
         If Not (ds Is Nothing) Then ds.Dispose()
     End Sub
 

@@ -24,6 +24,9 @@ Public Class PhotoTests
 
     <Fact>
     Public Sub AlbumViewListsAlbumsAndPagesThumbnailsByTwenty()
+        For i As Integer = 1 To 5
+            File.WriteAllText(Site.PathOf("photos/sample/notes" & i & ".txt"), "Not a picture")
+        Next
         Dim browser As New Browser(Site)
         browser.Get("AlbumView.aspx")
         Assert.Contains("<a href=AlbumView.aspx?Album=Sample>Sample - Sample pictures</a>", browser.Html)
@@ -35,6 +38,9 @@ Public Class PhotoTests
         browser.Get("AlbumView.aspx?Album=Sample&Page=2")
         Assert.Equal(Math.Min(count - 20, 20), Regex.Matches(browser.Html, "<img src='PicScaler.aspx").Count)
         Assert.Contains("<a href=AlbumView.aspx?Album=Sample&Page=1><< Previous</a>", browser.Html)
+        browser.Get("AlbumView.aspx?Page=1&Album=Sample")
+        Assert.Equal(20, Regex.Matches(browser.Html, "<a href='picview.aspx\?Album=Sample&file=").Count)
+        Assert.Contains("<a href=AlbumView.aspx?Album=Sample&Page=2>Next >></a>", browser.Html)
     End Sub
 
     <Fact>
