@@ -8,6 +8,7 @@ Public Class SiteExtras
             Return "File Does NOT Exsist"
         End If
         Dim AlbumLoc As String = ObtainAlbumLocation(Album)
+        If AlbumLoc Is Nothing Then Return "File Does NOT Exsist"
         Dim UpDate As System.IO.FileInfo = New System.IO.FileInfo(HttpContext.Current.Server.MapPath(AlbumLoc & Image))
         If UpDate.Exists = True Then
             CleanImageDatabases(Album, Image)

@@ -79,6 +79,12 @@ Public Class PhotoTests
         Assert.False(File.Exists(Site.PathOf("photos/sample/doomed.jpg")))
         Assert.DoesNotContain("doomed.jpg", File.ReadAllText(Site.PathOf("config/imagecomments.config")))
         Assert.DoesNotContain("doomed.jpg", File.ReadAllText(Site.PathOf("config/imagedescriptions.config")))
+
+        File.Copy(Site.Picture(), Site.PathOf("loose.jpg"), True)
+        browser.Get("picview.aspx?Album=Gone&file=loose.jpg")
+        browser.Post("__EVENTTARGET", "LBImageDelete")
+        Assert.Contains("Delete Failed: File Does NOT Exsist", browser.Html)
+        Assert.True(File.Exists(Site.PathOf("loose.jpg")))
     End Sub
 
     <Fact>
