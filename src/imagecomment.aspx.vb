@@ -73,10 +73,12 @@ Public Class imagecomment
     Private Sub ButtSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtSubmit.Click
         AddComment()
     End Sub
+    Private Shared ReadOnly CommentsLock As New Object
     Public Sub AddComment()
 
         Dim Drow As DataRow
         Dim ps_image As DataSet
+        System.Threading.Monitor.Enter(CommentsLock)
         Try
             ps_image = New DataSet
             ps_image.ReadXmlSchema(Server.MapPath("./config/ImageComments.xsd"))
@@ -107,6 +109,7 @@ Public Class imagecomment
             If ps_image Is Nothing = False Then
                 ps_image.Dispose()
             End If
+            System.Threading.Monitor.Exit(CommentsLock)
         End Try
     End Sub
 
@@ -142,7 +145,7 @@ Public Class imagecomment
         temps(5) = "\["
         temps(6) = "\]"
 
-        drs = dsCfg.Tables("Image").Select("FileName='" & Replace(Request.QueryString("file").ToString, "'", "''") & "'")
+        drs = dsCfg.Tables("Image").Select("FileName='" & Replace(Request.QueryString("file").ToString, "'", "''") & "' AND Album='" & Replace(Request.QueryString("Album").ToString, "'", "''") & "'")
         For Each dr In drs
             sReturn = sReturn & listing
             sReturn = Regex.Replace(sReturn, temps(0).ToString, EncodeField(dr.Item(5)))

@@ -35,7 +35,7 @@ Public Class ImageComments
         If foundRows2.Length = 1 Then
             Dim rwID2 As DataRow
             For Each rwID2 In foundRows2
-                If rwID2(2) Is Nothing Then
+                If IsDBNull(rwID2(2)) Then
                     ImageDesc = rwID2(1)
                 Else
                     ImageDesc = rwID2(2)
@@ -43,7 +43,7 @@ Public Class ImageComments
             Next
         End If
         If ImageDesc = Nothing Then
-            ImageDesc = FileName
+            ImageDesc = HttpUtility.HtmlEncode(FileName).Replace("[", "&#91;").Replace("]", "&#93;")
         End If
         datLayout.Reset()
         Dim Sum, Count As Double

@@ -146,5 +146,23 @@ Public Class PhotoTests
         Assert.Contains("<p>Ann rated it 4 on ", browser.Html)
         Assert.Contains("Lovely &#91;b&#93;blue&#91;/b&#93;", browser.Html)
         Assert.Contains("Cy rated it 0", browser.Html)
+
+        Dim config = Site.PathOf("config/ps_config.config")
+        Dim original = File.ReadAllText(config)
+        Directory.CreateDirectory(Site.PathOf("photos/other"))
+        Site.AddPicture("other", "rated.jpg")
+        File.WriteAllText(config, original.Insert(original.IndexOf("<HTML>"), "<PhotoAlbum><Name>Other</Name><Description>Others</Description><Location>~/photos/other/</Location></PhotoAlbum>"))
+        Try
+            browser.Get("imagecomment.aspx?Album=Other&file=rated.jpg")
+            Assert.Contains("Comments: 0", browser.Text())
+            browser.Post("__EVENTTARGET", "LBViewComments")
+            Assert.DoesNotContain("rated it", browser.Html)
+        Finally
+            File.WriteAllText(config, original)
+        End Try
+
+        Site.AddPicture("sample", "photo[1].jpg")
+        browser.Get("imagecomment.aspx?Album=Sample&file=photo[1].jpg")
+        Assert.Contains("<strong>photo&#91;1&#93;.jpg</strong>", browser.Html)
     End Sub
 End Class
