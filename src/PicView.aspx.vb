@@ -48,7 +48,7 @@ Partial Public Class PicView
         ImageLoad()
 
         If Not Request.UrlReferrer Is Nothing Then
-            If Request.UrlReferrer.AbsolutePath.ToLower = Request.ApplicationPath.ToLower + "/albumview.aspx" Then
+            If Request.UrlReferrer.AbsolutePath.ToLower = Request.ApplicationPath.TrimEnd("/"c).ToLower + "/albumview.aspx" Then
                 HLBack.NavigateUrl = "AlbumView.aspx" + Request.UrlReferrer.Query.ToString
                 HLBack.Text = "Return to Album at previous location"
             Else
@@ -69,15 +69,15 @@ Partial Public Class PicView
 
     Sub ImageLoad()
         If Request.Cookies("PicRes") Is Nothing Then
-            ImageMain.Src = "PicScaler.aspx?Album=" + Request.QueryString(0).ToString + "&file=" + CleanFileName
+            ImageMain.Src = "PicScaler.aspx?Album=" + Server.UrlEncode(Request.QueryString(0).ToString) + "&file=" + Server.UrlEncode(CleanFileName)
         Else
             If Val(Request.Cookies("PicRes").Value) <= 1600 Then
-                ImageMain.Src = "PicScaler.aspx?Album=" + Request.QueryString(0).ToString + "&file=" + CleanFileName + "&res=" + Request.Cookies("PicRes").Value
+                ImageMain.Src = "PicScaler.aspx?Album=" + Server.UrlEncode(Request.QueryString(0).ToString) + "&file=" + Server.UrlEncode(CleanFileName) + "&res=" + Request.Cookies("PicRes").Value
                 If Not IsPostBack Then
                     DDLResolutions.SelectedValue = Request.Cookies("PicRes").Value
                 End If
             Else
-                ImageMain.Src = "PicScaler.aspx?Album=" + Request.QueryString(0).ToString + "&file=" + CleanFileName
+                ImageMain.Src = "PicScaler.aspx?Album=" + Server.UrlEncode(Request.QueryString(0).ToString) + "&file=" + Server.UrlEncode(CleanFileName)
                 ImageMain.Alt = CleanFileName
             End If
         End If
@@ -148,7 +148,7 @@ Partial Public Class PicView
 
             'Check for a listing of the image in the description file
             If Not IsDBNull(DR.Item(6)) Then
-                If DR.Item(5) = Nothing Then
+                If IsDBNull(DR.Item(5)) OrElse DR.Item(5) = Nothing Then
                     'Not in the file listed with comments removing those variables
                     StrDetails = Regex.Replace(StrDetails, DescVars(3), "N/A")
                     StrDetails = Regex.Replace(StrDetails, DescVars(4), "N/A")
@@ -165,7 +165,7 @@ Partial Public Class PicView
             StrDetails = Regex.Replace(StrDetails, DescVars(0), ImgDate)
             StrDetails = Regex.Replace(StrDetails, DescVars(1), DR.Item(3))
             StrDetails = Regex.Replace(StrDetails, DescVars(2), DR.Item(4))
-            StrDetails = Regex.Replace(StrDetails, DescVars(5), DR.Item(7))
+            StrDetails = Regex.Replace(StrDetails, DescVars(5), Convert.ToString(DR.Item(7)))
             StrDetails = Regex.Replace(StrDetails, DescVars(6), "<")
             StrDetails = Regex.Replace(StrDetails, DescVars(7), ">")
         Next
@@ -214,7 +214,7 @@ Partial Public Class PicView
         PicRes.Expires = DateTime.Now.AddDays(90)
         Response.Cookies.Add(PicRes)
 
-        ImageMain.Src = "PicScaler.aspx?Album=" + Request.QueryString(0).ToString + "&file=" + CleanFileName + "&res=" + DDLResolutions.SelectedValue.ToString
+        ImageMain.Src = "PicScaler.aspx?Album=" + Server.UrlEncode(Request.QueryString(0).ToString) + "&file=" + Server.UrlEncode(CleanFileName) + "&res=" + DDLResolutions.SelectedValue.ToString
 
     End Sub
 

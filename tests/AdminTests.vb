@@ -202,5 +202,14 @@ Public Class AdminTests
         browser.Get("picview.aspx?Album=Sample&file=described.jpg")
         Assert.Contains("<strong>Harbour at dawn</strong><br />Boats at <i>dawn</i>", browser.Html)
         Assert.Matches("updated \d+/\d+/\d{4} [^<]* by admin", browser.Html)
+
+        Site.AddPicture("sample", "bare.jpg")
+        Dim descriptions = XDocument.Load(Site.PathOf("config/imagedescriptions.config"))
+        descriptions.Root.Add(New XElement("Image", New XElement("FileName", "bare.jpg"), New XElement("PostDate", "1/2/2026"), New XElement("OrigPoster", "admin"), New XElement("Updated", "3/4/2026"), New XElement("Album", "Sample")))
+        descriptions.Save(Site.PathOf("config/imagedescriptions.config"))
+        browser.Get("picview.aspx?Album=Sample&file=bare.jpg")
+        Assert.Contains("<strong>bare.jpg</strong><br /><br />Posted 1/2/2026 by admin, updated N/A by N/A", browser.Html)
+        browser.Get("imagecomment.aspx?Album=Sample&file=bare.jpg")
+        Assert.Contains("<strong>bare.jpg</strong>", browser.Html)
     End Sub
 End Class
