@@ -91,9 +91,9 @@ Public Class uploader
                     End If
                 End If
                 File1.PostedFile.SaveAs(Server.MapPath(GetPath() & FilePath))
-                lblError.Text = "Image Uploaded <br />Preview below (scaled to 800x600 settings)<br /><a href='../picview.aspx?Album=" & DDLAlbum.SelectedItem.Text.ToString & "&file=" & FilePath & "' target='_blank'>View Image Page Here</a>"
+                lblError.Text = "Image Uploaded <br />Preview below (scaled to 800x600 settings)<br /><a href='../picview.aspx?Album=" & Server.UrlEncode(DDLAlbum.SelectedItem.Text.ToString) & "&file=" & Server.UrlEncode(FilePath) & "' target='_blank'>View Image Page Here</a>"
                 Image1.Visible = True
-                Image1.ImageUrl = "../picscaler.aspx?Album=" & DDLAlbum.SelectedItem.Text.ToString & "&file=" & FilePath & "&res=800"
+                Image1.ImageUrl = "../picscaler.aspx?Album=" & Server.UrlEncode(DDLAlbum.SelectedItem.Text.ToString) & "&file=" & Server.UrlEncode(FilePath) & "&res=800"
             Else
                 lblError.Text = "Please select an album for the image"
             End If
@@ -160,7 +160,7 @@ Public Class uploader
 
         If CBGenRandom.Checked = False Then
             If TxtName.Text = "" Then
-                m = Regex.Matches("\" & File1.PostedFile.FileName.ToString, "\\[a-z_0-9\s\-!,\[\]\.]+\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
+                m = Regex.Matches("\" & File1.PostedFile.FileName.ToString, "\\[^\\/]+\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
                 RVal = m(0).ToString
                 RVal = RVal.Remove(0, 1)
             Else

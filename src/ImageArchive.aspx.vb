@@ -146,7 +146,7 @@ Public Class ImageArchive
 
             Me.lblArchivePrint.Text = sDate
         Catch ex As Exception
-
+            Throw
         End Try
 
 
@@ -171,7 +171,7 @@ Public Class ImageArchive
         Dim Site As New SiteExtras
 
         Try
-            If Not Request.QueryString("Page") Is Nothing Then
+            If IsNumeric(Request.QueryString("Page")) Then
                 pageNum = CDbl(Request.QueryString("Page"))
                 start = 20 * (pageNum - 1)
                 start = start - 1
@@ -208,7 +208,7 @@ Public Class ImageArchive
             counter = 0
             For Each imgFile In filenames
                 If position > start And position < start + 21 Then
-                    sDate = sDate & "<a href='picview.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & imgFile & "'>" & "<img src='PicScaler.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & imgFile & "&res=85' alt='" & imgFile & "'></a> "
+                    sDate = sDate & "<a href='picview.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(imgFile) & "'>" & "<img src='PicScaler.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(imgFile) & "&res=85' alt='" & Server.HtmlEncode(imgFile) & "'></a> "
                     counter = counter + 1
                     If counter = 5 Then
                         sDate = sDate & "<br />"

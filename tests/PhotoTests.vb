@@ -116,6 +116,7 @@ Public Class PhotoTests
     <Fact>
     Public Sub ImageArchiveFindsTodaysPictures()
         Site.AddPicture("sample", "archived.jpg")
+        Site.AddPicture("sample", "Bob's #1.jpg")
         Dim browser As New Browser(Site)
         browser.Get("ImageArchive.aspx")
         Dim day = Regex.Match(browser.Html, "<a href=ImageArchive.aspx\?Date=([^>]*)>" & Date.Today.Day & "\((\d+)\)</a>")
@@ -125,6 +126,8 @@ Public Class PhotoTests
         browser.Get("ImageArchive.aspx?Album=Sample&Date=" & day.Groups(1).Value)
         Assert.Equal(Math.Min(CInt(day.Groups(2).Value), 20), Regex.Matches(browser.Html, "<img src='PicScaler.aspx\?Album=Sample&file=").Count)
         Assert.Contains("Return to Search Results", browser.Html)
+        Dim pages = browser.Html & browser.Get("ImageArchive.aspx?Album=Sample&Date=" & day.Groups(1).Value & "&Page=2")
+        Assert.Contains("<a href='picview.aspx?Album=Sample&file=Bob%27s+%231.jpg'><img src='PicScaler.aspx?Album=Sample&file=Bob%27s+%231.jpg&res=85' alt='Bob&#39;s #1.jpg'></a>", pages)
     End Sub
 
     <Fact>
