@@ -69,7 +69,7 @@ Public Class PicScaler
                 'Where are we being copied from.
                 If Not context.Request.UrlReferrer Is Nothing Then
                     'Referred by another site.
-                    If context.Request.UrlReferrer.Host.ToString = context.Request.ServerVariables("HTTP_HOST").ToString Then
+                    If context.Request.UrlReferrer.Host.ToString = context.Request.Url.Host.ToString Then
                         'same server.
                         'Sure lets show the pic then.
                     Else
@@ -82,7 +82,7 @@ Public Class PicScaler
                         Exit Sub
                     End If
                 Else
-                    context.Response.Redirect(HttpContext.Current.Request.ApplicationPath & "/picview.aspx" & context.Request.Url.Query.ToString)
+                    context.Response.Redirect(HttpContext.Current.Request.ApplicationPath.TrimEnd("/"c) & "/picview.aspx" & context.Request.Url.Query.ToString)
                 End If
             End If
             If Not dataUnit Is Nothing Then dataUnit.Dispose()
