@@ -91,9 +91,9 @@ Public Class blogcomments
                 'number of comments.
                 If counter > tpage And counter <= tpage + 10 Then
                     If crow(5) = True Then
-                        cname = "<a href='mailto:" & crow(4) & "'>" & crow(3) & "</a>"
+                        cname = "<a href='mailto:" & Server.HtmlEncode(crow(4)) & "'>" & Server.HtmlEncode(crow(3)) & "</a>"
                     Else
-                        cname = crow(3)
+                        cname = Server.HtmlEncode(crow(3))
                     End If
                     If IsDBNull(crow(6)) Then
                         subject = "No Subject"
@@ -104,7 +104,7 @@ Public Class blogcomments
                             subject = crow(6)
                         End If
                     End If
-                    lblComments.Text = lblComments.Text & "<p>" & bc.CensorPost(subject) & " by: " & cname & "<br />" & "Posted: " & crow(2) & "<br />" & bc.CensorPost(crow(7)) & "</p>"
+                    lblComments.Text = lblComments.Text & "<p>" & bc.CensorPost(Server.HtmlEncode(subject)) & " by: " & cname & "<br />" & "Posted: " & crow(2) & "<br />" & bc.CensorPost(Server.HtmlEncode(crow(7))) & "</p>"
                 End If
                 counter = counter + 1
             Next
@@ -115,8 +115,11 @@ Public Class blogcomments
         End Try
     End Sub
 
+    Private Shared ReadOnly CommentsLock As New Object
+
     Sub AddComments()
         Dim dataUnit As DataSet
+        System.Threading.Monitor.Enter(CommentsLock)
         Try
             Dim newdatarow As DataRow
             dataUnit = New DataSet
@@ -146,6 +149,7 @@ Public Class blogcomments
             lblError.Text = myDataException.Message.ToString
         Finally
             If Not dataUnit Is Nothing Then dataUnit.Dispose()
+            System.Threading.Monitor.Exit(CommentsLock)
         End Try
     End Sub
 

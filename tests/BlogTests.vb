@@ -63,10 +63,10 @@ Public Class BlogTests
         Dim browser As New Browser(Site)
         Dim blogID = New Random().Next(10000, 99999).ToString()
         browser.Get("blogcomments.aspx?BlogID=" & blogID)
-        browser.Post("TxtName", "Ann", "TxtEmail", "ann@example.org", "CBShowMail", "on", "TxtSubject", "First", "TxtComment", "What a DARN fine day", "Button1", "Add Comment")
+        browser.Post("TxtName", "Ann & Bo", "TxtEmail", "ann.o'neil@example.org", "CBShowMail", "on", "TxtSubject", "First < second", "TxtComment", "What a DARN fine day & night", "Button1", "Add Comment")
         Assert.Contains("Comment added!", browser.Html)
-        Assert.Contains("<a href='mailto:ann@example.org'>Ann</a>", browser.Html)
-        Assert.Contains("What a d**n fine day", browser.Html)
+        Assert.Contains("First &lt; second by: <a href='mailto:ann.o&#39;neil@example.org'>Ann &amp; Bo</a>", browser.Html)
+        Assert.Contains("What a d**n fine day &amp; night", browser.Html)
         For i As Integer = 2 To 11
             browser.Post("TxtName", "Bob", "TxtEmail", "bob@example.org", "TxtSubject", "", "TxtComment", "Comment " & i, "Button1", "Add Comment")
         Next
@@ -81,6 +81,16 @@ Public Class BlogTests
         Assert.Equal(1, Regex.Matches(browser.Html, " by: ").Count)
         Assert.Contains("Comment 11", browser.Html)
         Assert.Contains("id=""HLPrev"" href=""blogcomments.aspx?BlogID=" & blogID & "&amp;Page=-1""", browser.Html)
+
+        Dim visitors = Enumerable.Range(1, 8).Select(Function(i) New Browser(Site)).ToList()
+        For Each visitor In visitors
+            visitor.Get("blogcomments.aspx?BlogID=" & blogID & "1")
+        Next
+        Dim posts = visitors.Select(Function(visitor) New Threading.Thread(Sub() visitor.Post("TxtName", "Guest", "TxtComment", "At once", "Button1", "Add Comment"))).ToList()
+        posts.ForEach(Sub(post) post.Start())
+        posts.ForEach(Sub(post) post.Join())
+        browser.Get("blogcomments.aspx?BlogID=" & blogID & "1")
+        Assert.Equal(8, Regex.Matches(browser.Html, " by: Guest").Count)
     End Sub
 
     <Fact>
