@@ -86,8 +86,10 @@ Partial Class proProfileImage
             DS.Dispose()
         End Try
     End Sub
+    Private Shared ReadOnly UsersLock As New Object
     Private Sub ButtonUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUpdate.Click
         Dim DS As DataSet = New DataSet
+        System.Threading.Monitor.Enter(UsersLock)
         Try
             DS.ReadXmlSchema(Server.MapPath("../config/users.xsd"))
             DS.ReadXml(Server.MapPath("../config/users.config"))
@@ -126,6 +128,7 @@ Partial Class proProfileImage
             lblError.Text = "Error Occured: " & Ex.Message.ToString
         Finally
             DS.Dispose()
+            System.Threading.Monitor.Exit(UsersLock)
         End Try
     End Sub
     Private Function PicUpload() As String
@@ -136,7 +139,7 @@ Partial Class proProfileImage
             ProfileImage.PostedFile.SaveAs(Server.MapPath("../photos/profileimages/" & FileImageName))
             Return System.Web.HttpContext.Current.Request.ApplicationPath() & "/photos/profileimages/" & FileImageName
         Else
-            Throw New Exception("Please check the file and upload again")
+            Throw New DataException("Please check the file and upload again")
         End If
     End Function
     Private Function FileCheck() As Boolean

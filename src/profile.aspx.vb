@@ -61,23 +61,23 @@ Public Class Profile
                         ImageProfile.Visible = True
                         ImageProfile.ImageUrl = CStr(DR(13))
                     End If
-                    lblUser.Text = CStr(DR(0))
-                    lblName.Text = CStr(DR(1))
-                    lblOccupation.Text = CStr(DR(3))
-                    lblLocation.Text = CStr(DR(4))
-                    lblIntrests.Text = CStr(DR(5))
+                    lblUser.Text = Server.HtmlEncode(CStr(DR(0)))
+                    lblName.Text = Server.HtmlEncode(CStr(DR(1)))
+                    lblOccupation.Text = Server.HtmlEncode(CStr(DR(3)))
+                    lblLocation.Text = Server.HtmlEncode(CStr(DR(4)))
+                    lblIntrests.Text = Server.HtmlEncode(CStr(DR(5)))
 
                     If DR(7) = "True" Then
-                        lblEmail.Text = CStr(DR(6))
+                        lblEmail.Text = Server.HtmlEncode(CStr(DR(6)))
                     Else
                         lblEmail.Text = "Email not publicly available"
                     End If
-                    lblBIO.Text = CStr(DR(8))
+                    lblBIO.Text = Server.HtmlEncode(CStr(DR(8)))
                     'Instant Messangers
-                    lblAIM.Text = CStr(DR(9))
-                    lblMSN.Text = CStr(DR(10))
-                    lblICQ.Text = CStr(DR(11))
-                    lblYahoo.Text = CStr(DR(12))
+                    lblAIM.Text = Server.HtmlEncode(CStr(DR(9)))
+                    lblMSN.Text = Server.HtmlEncode(CStr(DR(10)))
+                    lblICQ.Text = Server.HtmlEncode(CStr(DR(11)))
+                    lblYahoo.Text = Server.HtmlEncode(CStr(DR(12)))
 
                     lblError.Visible = False
                     PanelProfile.Visible = True

@@ -153,7 +153,10 @@ Public Class AdminTests
         browser.Get("admin/proProfileImage.aspx")
         Assert.Contains("value=""Administrator"" name=""TBName""", browser.Html)
         Dim picture = File.ReadAllBytes(Site.Picture())
-        browser.PostFile("ProfileImage", "me.jpg", picture, "TBOccupation", "Photographer", "TBEmail", "admin@example.org", "CBDisplayEmail", "on", "ButtonUpdate", "Update")
+        browser.PostFile("ProfileImage", "notes.txt", picture, "TBOccupation", "Thief", "ButtonUpdate", "Update")
+        Assert.Contains("Error Occured: Please check the file and upload again", browser.Html)
+        browser.Get("admin/proProfileImage.aspx")
+        browser.PostFile("ProfileImage", "me.jpg", picture, "TBOccupation", "Photographer", "TBLocation", "R&D < QA", "TBEmail", "admin@example.org", "CBDisplayEmail", "on", "ButtonUpdate", "Update")
         Assert.Contains("Changes Successful", browser.Html)
         Dim src = Regex.Match(browser.Html, "<img id=""ImageProfile"" src=""(/CalneLio/photos/profileimages/\d{8}\.jpg)""").Groups(1).Value
         Assert.NotEqual("", src)
@@ -163,6 +166,17 @@ Public Class AdminTests
         Assert.Contains("Occupation: Photographer", visitor.Text())
         Assert.Contains("Email: admin@example.org", visitor.Text())
         Assert.Contains("src=""" & src & """", visitor.Html)
+        Assert.Contains("Location: R&amp;D &lt; QA", visitor.Text())
+
+        Dim editors = Enumerable.Range(1, 8).Select(Function(i) New Browser(Site)).ToList()
+        For Each editor In editors
+            editor.SignIn()
+            editor.Get("admin/proProfileImage.aspx")
+        Next
+        Dim saves = editors.Select(Function(editor) New Threading.Thread(Sub() editor.PostFile("ProfileImage", "me.jpg", picture, "TBICQ", "At once", "ButtonUpdate", "Update"))).ToList()
+        saves.ForEach(Sub(save) save.Start())
+        saves.ForEach(Sub(save) save.Join())
+        Assert.All(editors, Sub(editor) Assert.Contains("Changes Successful", editor.Html))
     End Sub
 
     <Fact>
