@@ -67,6 +67,9 @@ Public Class AdminNews
             xmladd.ReadXml(Server.MapPath("../config/blog.config"))
             twAdd = xmladd.Tables(0).NewRow
             twAdd.Item(0) = xmladd.Tables(0).Rows.Count + 1
+            For Each Row As DataRow In xmladd.Tables(0).Rows
+                If Val(Row(0)) >= Val(twAdd.Item(0)) Then twAdd.Item(0) = Val(Row(0)) + 1
+            Next
             twAdd.Item(1) = DateTime.Now.ToString
             twAdd.Item(2) = User.Identity.Name
             twAdd.Item(3) = TxtSubject.Text
@@ -152,7 +155,7 @@ Public Class AdminNews
             xmldelete = New DataSet
             xmldelete.ReadXmlSchema(Server.MapPath("../config/blog.xsd"))
             xmldelete.ReadXml(Server.MapPath("../config/blog.config"))
-            For rowvar = 0 To xmldelete.Tables(0).Rows.Count - 1
+            For rowvar = xmldelete.Tables(0).Rows.Count - 1 To 0 Step -1
                 If Val(Request.QueryString(1)) = xmldelete.Tables(0).Rows(rowvar).Item(0) Then
                     xmldelete.Tables(0).Rows(rowvar).Delete()
                 End If
@@ -229,7 +232,7 @@ Public Class AdminNews
             xmldelete = New DataSet
             xmldelete.ReadXmlSchema(Server.MapPath("../config/blogcomments.xsd"))
             xmldelete.ReadXml(Server.MapPath("../config/blogcomments.config"))
-            For rowvar = 0 To xmldelete.Tables(0).Rows.Count - 1
+            For rowvar = xmldelete.Tables(0).Rows.Count - 1 To 0 Step -1
                 If BID = xmldelete.Tables(0).Rows(rowvar).Item(1) Then
                     xmldelete.Tables(0).Rows(rowvar).Delete()
                 End If

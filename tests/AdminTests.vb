@@ -43,6 +43,9 @@ Public Class AdminTests
         Assert.NotEqual("", id)
         browser.Get("blogcomments.aspx?BlogID=" & id)
         browser.Post("TxtName", "Ann", "TxtComment", "Doomed comment", "Button1", "Add Comment")
+        Dim later = BlogTests.AddEntry(browser, "Later entry " & Guid.NewGuid().ToString("N"), "Stays")
+        browser.Get("blogcomments.aspx?BlogID=" & later)
+        browser.Post("TxtName", "Bo", "TxtComment", "Kept comment", "Button1", "Add Comment")
         browser.Get("admin/blog.aspx?a=edit&id=" & id)
         Assert.Contains("value=""" & subject & """", browser.Html)
         browser.Post("TxtUpdateSubject", subject & " edited", "TxtUpdateText", "New words", "Button2", "Update")
@@ -55,6 +58,8 @@ Public Class AdminTests
         browser.Post("Button3", "Delete")
         Assert.DoesNotContain(subject, File.ReadAllText(Site.PathOf("config/blog.config")))
         Assert.DoesNotContain("Doomed comment", File.ReadAllText(Site.PathOf("config/blogcomments.config")))
+        Assert.Contains("Kept comment", File.ReadAllText(Site.PathOf("config/blogcomments.config")))
+        Assert.NotEqual(later, BlogTests.AddEntry(browser, "Newer entry " & Guid.NewGuid().ToString("N"), "After the delete"))
     End Sub
 
     <Fact>
