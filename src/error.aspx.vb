@@ -41,9 +41,9 @@ Public Class _error
     End Sub
 
     Public Sub PrintError()
-        ' QueryString(0) takes the first value whatever its key, and it throws when there is no
-        ' query string. Encoding shows the value as text rather than markup.
-        lblErrorPage.Text = Server.HtmlEncode(Request.QueryString(0).ToString)
+        ' QueryString(0) takes the first value whatever its key; with no query string the page
+        ' is left blank. Encoding shows the value as text rather than markup.
+        If Request.QueryString.Count > 0 Then lblErrorPage.Text = Server.HtmlEncode(Request.QueryString(0).ToString)
         ' This is server local time when the page renders, not when the error occurred.
         lblErrorTime.Text = DateTime.Now.ToString
     End Sub

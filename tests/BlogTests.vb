@@ -114,7 +114,7 @@ Public Class BlogTests
     Public Sub RssListsTheLatestEntries()
         Dim browser As New Browser(Site)
         browser.SignIn()
-        Dim subject = "Feed entry " & Guid.NewGuid().ToString("N")
+        Dim subject = "Feed & entry " & Guid.NewGuid().ToString("N")
         Dim id = AddEntry(browser, subject, "Fed [b]text[/b]")
         Dim title = Regex.Match(browser.Get("default.aspx"), "<title>(.*)</title>").Groups(1).Value
         Dim channel = XDocument.Parse(browser.Get("rss.aspx")).Root.Element("channel")
@@ -148,6 +148,9 @@ Public Class BlogTests
         Assert.Equal("/CalneLio/error.aspx", browser.Url.AbsolutePath)
         Assert.Contains("Page: /CalneLio/AlbumView.aspx", browser.Text())
         Assert.Matches("Time: \d+/\d+/\d{4} ", browser.Text())
+        browser.Get("error.aspx")
+        Assert.Equal("/CalneLio/error.aspx", browser.Url.PathAndQuery)
+        Assert.Contains("Sorry, the page failed", browser.Html)
     End Sub
 
     <Fact>
