@@ -27,7 +27,7 @@ Public Class WebLog
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Response.Filter = New ResponseFilter(Response.Filter)
-        If Not Request.QueryString("Date") Is Nothing Then
+        If IsDate(Request.QueryString("Date")) Then
             LoadArchiveDate()
             lblDate.Text = Server.HtmlEncode(Request.QueryString("Date"))
             lblCount.Text() = CStr(GetWebLogEntryCount(Request.QueryString("Date")))

@@ -199,7 +199,7 @@ Partial Class config
             Exit Sub
         End If
         confDR = confDS.Tables("PhotoAlbum").NewRow
-        confDR(0) = TxtNewName.Text
+        confDR(0) = Trim(TxtNewName.Text)
         confDR(1) = TxtNewDesc.Text
         confDR(2) = TxtNewLoc.Text
         confDS.Tables("PhotoAlbum").Rows.Add(confDR)
@@ -220,7 +220,7 @@ Partial Class config
     'Delete album
     Private Sub CBDelete_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBDelete.CheckedChanged
         Dim DATrue As Boolean = False
-        If Not DDLAlbum.SelectedValue = "Please Select an Album" Or DATrue And CBDelete.Checked Then
+        If (Not DDLAlbum.SelectedValue = "Please Select an Album" Or DATrue) And CBDelete.Checked Then
             Dim confDS As New DataSet
             confDS.ReadXmlSchema(Server.MapPath("../config/ps_config.xsd"))
             confDS.ReadXml(Server.MapPath("../config/ps_config.config"))
@@ -340,7 +340,7 @@ Partial Class config
     'Delete user
     Private Sub CBUserDelete_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBUserDelete.CheckedChanged
         Dim DATrue As Boolean = False
-        If Not DDLUsers.SelectedValue = "Please Select a User" Or DATrue And CBDelete.Checked Then
+        If (Not DDLUsers.SelectedValue = "Please Select a User" Or DATrue) And CBUserDelete.Checked Then
             Dim userDS As New DataSet
             userDS.ReadXmlSchema(Server.MapPath("../config/users.xsd"))
             userDS.ReadXml(Server.MapPath("../config/users.config"))
