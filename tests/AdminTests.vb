@@ -178,9 +178,7 @@ Public Class AdminTests
             editor.SignIn()
             editor.Get("admin/proProfileImage.aspx")
         Next
-        Dim saves = editors.Select(Function(editor) New Threading.Thread(Sub() editor.PostFile("ProfileImage", "me.jpg", picture, "TBICQ", "At once", "ButtonUpdate", "Update"))).ToList()
-        saves.ForEach(Sub(save) save.Start())
-        saves.ForEach(Sub(save) save.Join())
+        Browser.AtOnce(editors, Sub(editor) editor.PostFile("ProfileImage", "me.jpg", picture, "TBICQ", "At once", "ButtonUpdate", "Update"))
         Assert.All(editors, Sub(editor) Assert.Contains("Changes Successful", editor.Html))
     End Sub
 

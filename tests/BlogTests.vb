@@ -86,9 +86,7 @@ Public Class BlogTests
         For Each visitor In visitors
             visitor.Get("blogcomments.aspx?BlogID=" & blogID & "1")
         Next
-        Dim posts = visitors.Select(Function(visitor) New Threading.Thread(Sub() visitor.Post("TxtName", "Guest", "TxtComment", "At once", "Button1", "Add Comment"))).ToList()
-        posts.ForEach(Sub(post) post.Start())
-        posts.ForEach(Sub(post) post.Join())
+        Browser.AtOnce(visitors, Sub(visitor) visitor.Post("TxtName", "Guest", "TxtComment", "At once", "Button1", "Add Comment"))
         browser.Get("blogcomments.aspx?BlogID=" & blogID & "1")
         Assert.Equal(8, Regex.Matches(browser.Html, " by: Guest").Count)
     End Sub

@@ -186,6 +186,14 @@ Public Class Browser
         Return If(m.Success, WebUtility.HtmlDecode(m.Groups(1).Value), Nothing)
     End Function
 
+    ' Runs the action for each browser at the same moment, each on a thread of its own: the thread
+    ' pool of a small machine would run them nearly one after another.
+    Public Shared Sub AtOnce(browsers As IEnumerable(Of Browser), action As Action(Of Browser))
+        Dim threads = browsers.Select(Function(browser) New Threading.Thread(Sub() action(browser))).ToList()
+        threads.ForEach(Sub(thread) thread.Start())
+        threads.ForEach(Sub(thread) thread.Join())
+    End Sub
+
     Public Sub SignIn(Optional user As String = "admin", Optional password As String = "calnelio")
         [Get]("login.aspx")
         Post("TxtUserName", user, "TxtPassword", password, "BtnSignIn", "Sign in")
