@@ -55,7 +55,6 @@ Public Class Homepage
 
     Private Sub Load_Blogs()
         Dim SQL, Template, Strip As String
-        Dim NewsString As String
         Dim BlogEx As New BlogExtras
         Dim MaxLen As Double
         Dim Pattern(10) As String
@@ -160,7 +159,6 @@ Public Class Homepage
             iRow = Nothing
             Pattern = Nothing
             Strip = Nothing
-            NewsString = Nothing
             BlogEx = Nothing
             MaxLen = Nothing
         End Try

@@ -99,20 +99,17 @@ Public Class ResponseFilter
 
         Dim chars(_decoder.GetCharCount(buffer, offset, count) - 1) As Char
         _decoder.GetChars(buffer, offset, count, chars, 0)
-        Dim strBuffer As String = New String(chars)
         Dim data() As Byte
 
-        Dim html As String = strBuffer
+        Dim html As String = New String(chars)
 
-        Dim reWebTopic As New Regex("</span>", RegexOptions.IgnoreCase)
-        If reWebTopic.IsMatch(html) Then
-            Dim strWebTopic As String = Regex.Replace(html, "<[/]? \s* span [^\>]*>", " ", RegexOptions.IgnorePatternWhitespace Or RegexOptions.Multiline)
-            html = strWebTopic
+        Dim reSpan As New Regex("</span>", RegexOptions.IgnoreCase)
+        If reSpan.IsMatch(html) Then
+            html = Regex.Replace(html, "<[/]? \s* span [^\>]*>", " ", RegexOptions.IgnorePatternWhitespace Or RegexOptions.Multiline)
         End If
         Dim reJavaScript As New Regex("</script>", RegexOptions.IgnoreCase)
         If reJavaScript.IsMatch(html) Then
-            Dim strJS As String = Regex.Replace(html, "<script language=""javascript"">", "<script type=""text/javascript"">")
-            html = strJS
+            html = Regex.Replace(html, "<script language=""javascript"">", "<script type=""text/javascript"">")
         End If
 
         data = System.Text.UTF8Encoding.UTF8.GetBytes(html)

@@ -3,7 +3,6 @@ Imports System.Web
 Public Class SiteDetails
 
     Function Title() As String
-        Dim ObjContext As HttpContext
         Dim psData As New DataSet
         psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
         psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
@@ -17,7 +16,6 @@ Public Class SiteDetails
             PSData.Dispose()
             PSData = Nothing
         End If
-        ObjContext = Nothing
         foundRows = Nothing
         rwID = Nothing
         Return Output
@@ -25,7 +23,6 @@ Public Class SiteDetails
 
 
     Function Description() As String
-        Dim ObjContext As HttpContext
         Dim psData As New DataSet
         psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
         psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
@@ -39,7 +36,6 @@ Public Class SiteDetails
             PSData.Dispose()
             PSData = Nothing
         End If
-        ObjContext = Nothing
         foundRows = Nothing
         rwID = Nothing
         Return Output
@@ -47,7 +43,6 @@ Public Class SiteDetails
 
 
     Function RSSLanguage() As String
-        Dim ObjContext As HttpContext
         Dim psData As New DataSet
         psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
         psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
@@ -61,7 +56,6 @@ Public Class SiteDetails
             PSData.Dispose()
             PSData = Nothing
         End If
-        ObjContext = Nothing
         foundRows = Nothing
         rwID = Nothing
         Return Output

@@ -36,7 +36,6 @@ Public Class SiteExtras
     End Function
 
     Private Sub CleanImageDatabases(ByVal Album As String, ByVal Image As String)
-        Dim ObjContext As HttpContext
         Dim ds As DataSet = New DataSet()
         ds.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/imagecomments.xsd")
         ds.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/imagecomments.config")
@@ -70,7 +69,6 @@ Public Class SiteExtras
             ds.Dispose()
             ds = Nothing
         End If
-        ObjContext = Nothing
         row = Nothing
     End Sub
 

@@ -1,12 +1,8 @@
 Public Class VersionInfo
     Public Function GetVersion() As String
-        Dim v As String
-        v = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString()
-        Return v
+        Return System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString()
     End Function
     Public Function GetCompile() As String
-        Dim v As String
-        v = "Thursday, June 3rd, 2004"
-        Return v
+        Return "Thursday, June 3rd, 2004"
     End Function
 End Class

@@ -94,11 +94,8 @@ Public Class AdminNews
             xmledit.ReadXmlSchema(Server.MapPath("../config/blog.xsd"))
             xmledit.ReadXml(Server.MapPath("../config/blog.config"))
             foundrows = xmledit.Tables(0).Select("", "Time DESC")
-            Dim recrow As DataRow
             For Each dr In foundrows
-                recrow = dr
-                lblEditLinks.Text &= "<tr><td nowrap='nowrap'><a href=blog.aspx?a=edit&id=" & recrow(0) & ">" & recrow(3) & "</a></td><td>" & recrow(2) & "</td><td nowrap='nowrap'>" & recrow(1) & "</td>"
-                recrow = Nothing
+                lblEditLinks.Text &= "<tr><td nowrap='nowrap'><a href=blog.aspx?a=edit&id=" & dr(0) & ">" & dr(3) & "</a></td><td>" & dr(2) & "</td><td nowrap='nowrap'>" & dr(1) & "</td>"
             Next
         Catch ex As DataException
             lblError.Text = "<br />" & ex.Message.ToString()

@@ -7,18 +7,15 @@ Public Class BlogExtras
         Dim datCommData As New DataSet
         datCommData.ReadXml(HttpContext.Current.Server.MapPath("./config/blogcomments.config"))
         datCommData.ReadXmlSchema(HttpContext.Current.Server.MapPath("./config/blogcomments.xsd"))
-        Dim ObjContext As HttpContext
         Dim foundComment As DataRow() = datCommData.Tables(0).Select("BlogID='" & CType(BlogID, String) & "'")
         CommCount = foundComment.Length
         If Not datCommData Is Nothing Then
             datCommData.Dispose()
         End If
-        ObjContext = Nothing
         foundComment = Nothing
     End Function
 
     Function GetDisplayName(ByVal username As String) As String
-        Dim ObjContext As HttpContext
         Dim datUserData As New DataSet
         datUserData.ReadXml(HttpContext.Current.Server.MapPath("./config/users.config"))
         datUserData.ReadXmlSchema(HttpContext.Current.Server.MapPath("./config/users.xsd"))
@@ -35,7 +32,6 @@ Public Class BlogExtras
         If Not datUserData Is Nothing Then
             datUserData.Dispose()
         End If
-        ObjContext = Nothing
         Return displayName
     End Function
 
@@ -43,7 +39,6 @@ Public Class BlogExtras
         Dim psData As New DataSet
         psData.ReadXmlSchema(HttpContext.Current.Server.MapPath("./config/ps_config.xsd"))
         psData.ReadXml(HttpContext.Current.Server.MapPath("./config/ps_config.config"))
-        Dim ObjContext As HttpContext
         Dim DataRow As DataRow
         For Each DataRow In psData.Tables("Censor").Rows
             post = Regex.Replace(post, DataRow(0), DataRow(1), RegexOptions.IgnoreCase)
@@ -51,7 +46,6 @@ Public Class BlogExtras
         If Not psData Is Nothing Then
             psData.Dispose()
         End If
-        ObjContext = Nothing
         Return post
     End Function
 End Class

@@ -219,8 +219,7 @@ Partial Class config
     End Sub
     'Delete album
     Private Sub CBDelete_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBDelete.CheckedChanged
-        Dim DATrue As Boolean = False
-        If (Not DDLAlbum.SelectedValue = "Please Select an Album" Or DATrue) And CBDelete.Checked Then
+        If (Not DDLAlbum.SelectedValue = "Please Select an Album") And CBDelete.Checked Then
             Dim confDS As New DataSet
             confDS.ReadXmlSchema(Server.MapPath("../config/ps_config.xsd"))
             confDS.ReadXml(Server.MapPath("../config/ps_config.config"))
@@ -236,8 +235,7 @@ Partial Class config
     End Sub
     'Update album
     Private Sub BtnPhotoUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnPhotoUpdate.Click
-        Dim DATrue As Boolean = False
-        If Not DDLAlbum.SelectedValue = "Please Select an Album" Or DATrue = True Then
+        If Not DDLAlbum.SelectedValue = "Please Select an Album" Then
             Dim confDS As New DataSet
             confDS.ReadXmlSchema(Server.MapPath("../config/ps_config.xsd"))
             confDS.ReadXml(Server.MapPath("../config/ps_config.config"))
@@ -312,8 +310,7 @@ Partial Class config
     End Sub
     'Update user
     Private Sub BtnUserUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnUserUpdate.Click
-        Dim DATrue As Boolean = False
-        If Not DDLUsers.SelectedValue = "Please Select a User" Or DATrue = True Then
+        If Not DDLUsers.SelectedValue = "Please Select a User" Then
             Dim DMD5 As New IXRORA.DataHash.MD5
             Dim userDS As New DataSet
             userDS.ReadXmlSchema(Server.MapPath("../config/users.xsd"))
@@ -339,8 +336,7 @@ Partial Class config
     End Sub
     'Delete user
     Private Sub CBUserDelete_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBUserDelete.CheckedChanged
-        Dim DATrue As Boolean = False
-        If (Not DDLUsers.SelectedValue = "Please Select a User" Or DATrue) And CBUserDelete.Checked Then
+        If (Not DDLUsers.SelectedValue = "Please Select a User") And CBUserDelete.Checked Then
             Dim userDS As New DataSet
             userDS.ReadXmlSchema(Server.MapPath("../config/users.xsd"))
             userDS.ReadXml(Server.MapPath("../config/users.config"))

@@ -47,9 +47,7 @@ Partial Class proProfileImage
             If matchCollect.Length = 1 Then
 
                 'Will only execute once
-                Dim drs As DataRow
-                For Each drs In matchCollect
-                    DR = drs
+                For Each DR In matchCollect
 
                     If DR(13) = "N/A" Then
                         ImageProfile.Visible = False

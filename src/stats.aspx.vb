@@ -111,9 +111,7 @@ Partial Class stats
         Dim strImages As Double = 0
         Dim strPicSize As Double = 0
 
-        Dim drs As DataRow
-        For Each drs In matchCollect
-            DR = drs
+        For Each DR In matchCollect
             dirPhotoInfo = New DirectoryInfo(Server.MapPath(DR(2)))
             filInfoCollection = dirPhotoInfo.GetFiles("*.*")
             For Each filInfo In filInfoCollection
