@@ -149,7 +149,7 @@ Public Class Homepage
 
         Catch ex As DataException
             ' This replaces any previews already appended.
-            lblnews.Text = "<strong>Web Log unable to load.</strong><br />" & ex.Message.ToString
+            lblnews.Text = "<strong>Web Log unable to load.</strong><br />" & ex.Message
         Finally
             SQL = Nothing
             Template = Nothing

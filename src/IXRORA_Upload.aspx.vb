@@ -91,9 +91,9 @@ Public Class uploader
                     End If
                 End If
                 File1.PostedFile.SaveAs(Server.MapPath(GetPath() & FilePath))
-                lblError.Text = "Image Uploaded <br />Preview below (scaled to 800x600 settings)<br /><a href='../picview.aspx?Album=" & Server.UrlEncode(DDLAlbum.SelectedItem.Text.ToString) & "&file=" & Server.UrlEncode(FilePath) & "' target='_blank'>View Image Page Here</a>"
+                lblError.Text = "Image Uploaded <br />Preview below (scaled to 800x600 settings)<br /><a href='../picview.aspx?Album=" & Server.UrlEncode(DDLAlbum.SelectedItem.Text) & "&file=" & Server.UrlEncode(FilePath) & "' target='_blank'>View Image Page Here</a>"
                 Image1.Visible = True
-                Image1.ImageUrl = "../picscaler.aspx?Album=" & Server.UrlEncode(DDLAlbum.SelectedItem.Text.ToString) & "&file=" & Server.UrlEncode(FilePath) & "&res=800"
+                Image1.ImageUrl = "../picscaler.aspx?Album=" & Server.UrlEncode(DDLAlbum.SelectedItem.Text) & "&file=" & Server.UrlEncode(FilePath) & "&res=800"
             Else
                 lblError.Text = "Please select an album for the image"
             End If
@@ -111,8 +111,8 @@ Public Class uploader
     Private Function FileCheck() As Boolean
         If (File1.PostedFile Is Nothing) Then Return False
         If File1.PostedFile.ContentLength = 0 Then Return False
-        If (Regex.IsMatch(File1.PostedFile.FileName.ToString, "\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)) Then
-            Dim m As MatchCollection = Regex.Matches(File1.PostedFile.FileName.ToString, "\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
+        If (Regex.IsMatch(File1.PostedFile.FileName, "\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)) Then
+            Dim m As MatchCollection = Regex.Matches(File1.PostedFile.FileName, "\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
             Dim FilePostfix As String = m(0).ToString
             FilePostfix = FilePostfix.ToLower
             Select Case FilePostfix
@@ -155,12 +155,12 @@ Public Class uploader
         RVal = ""
         FilePostfix = File1.PostedFile.FileName.Substring(File1.PostedFile.FileName.Length - 4, 4)
 
-        m = Regex.Matches(File1.PostedFile.FileName.ToString, "\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
+        m = Regex.Matches(File1.PostedFile.FileName, "\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
         FilePostfix = m(0).ToString
 
         If CBGenRandom.Checked = False Then
             If TxtName.Text = "" Then
-                m = Regex.Matches("\" & File1.PostedFile.FileName.ToString, "\\[^\\/]+\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
+                m = Regex.Matches("\" & File1.PostedFile.FileName, "\\[^\\/]+\.[a-zA-Z\s]{2,6}$", RegexOptions.IgnoreCase)
                 RVal = m(0).ToString
                 RVal = RVal.Remove(0, 1)
             Else

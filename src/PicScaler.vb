@@ -69,7 +69,7 @@ Public Class PicScaler
                 'Where are we being copied from.
                 If Not context.Request.UrlReferrer Is Nothing Then
                     'Referred by another site.
-                    If context.Request.UrlReferrer.Host.ToString = context.Request.Url.Host.ToString Then
+                    If context.Request.UrlReferrer.Host = context.Request.Url.Host Then
                         'same server.
                         'Sure lets show the pic then.
                     Else
@@ -82,7 +82,7 @@ Public Class PicScaler
                         Exit Sub
                     End If
                 Else
-                    context.Response.Redirect(HttpContext.Current.Request.ApplicationPath.TrimEnd("/"c) & "/picview.aspx" & context.Request.Url.Query.ToString)
+                    context.Response.Redirect(HttpContext.Current.Request.ApplicationPath.TrimEnd("/"c) & "/picview.aspx" & context.Request.Url.Query)
                 End If
             End If
             If Not dataUnit Is Nothing Then dataUnit.Dispose()
@@ -105,7 +105,7 @@ Public Class PicScaler
             LoadPic3 = Image.FromFile(ResolveAlbumFile(context, PicPath, context.Request.QueryString.Item(1)))
 
             If Not context.Request.QueryString("res") Is Nothing Then
-                If Val(context.Request.QueryString("res").ToString) <= "1600" And Val(context.Request.QueryString("res").ToString) >= 50 Then
+                If Val(context.Request.QueryString("res").ToString) <= 1600 And Val(context.Request.QueryString("res").ToString) >= 50 Then
                     DefaultPicRes = Val(context.Request.QueryString("res"))
                 End If
             End If

@@ -34,7 +34,7 @@ Partial Public Class PicView
 
         If Request.QueryString.HasKeys = False Then
             Response.Redirect("default.aspx")
-        ElseIf Request.QueryString.Keys.Count < "2" Then
+        ElseIf Request.QueryString.Keys.Count < 2 Then
             Response.Redirect("default.aspx")
         End If
 
@@ -49,13 +49,13 @@ Partial Public Class PicView
 
         If Not Request.UrlReferrer Is Nothing Then
             If Request.UrlReferrer.AbsolutePath.ToLower = Request.ApplicationPath.TrimEnd("/"c).ToLower + "/albumview.aspx" Then
-                HLBack.NavigateUrl = "AlbumView.aspx" + Request.UrlReferrer.Query.ToString
+                HLBack.NavigateUrl = "AlbumView.aspx" + Request.UrlReferrer.Query
                 HLBack.Text = "Return to Album at previous location"
             Else
                 HLBack.Visible = False
             End If
         End If
-        HLDescAdd.NavigateUrl = "admin/image.aspx" + Request.Url.Query.ToString
+        HLDescAdd.NavigateUrl = "admin/image.aspx" + Request.Url.Query
         DescPrint()
         Load_Index()
 
@@ -81,7 +81,7 @@ Partial Public Class PicView
                 ImageMain.Alt = CleanFileName
             End If
         End If
-        HLComment.NavigateUrl = "imagecomment.aspx" + Request.Url.Query.ToString
+        HLComment.NavigateUrl = "imagecomment.aspx" + Request.Url.Query
     End Sub
 
     Sub DescPrint()
@@ -210,11 +210,11 @@ Partial Public Class PicView
             PicRes = Request.Cookies("PicRes")
         End If
 
-        PicRes.Value = DDLResolutions.SelectedValue.ToString
+        PicRes.Value = DDLResolutions.SelectedValue
         PicRes.Expires = DateTime.Now.AddDays(90)
         Response.Cookies.Add(PicRes)
 
-        ImageMain.Src = "PicScaler.aspx?Album=" + Server.UrlEncode(Request.QueryString(0).ToString) + "&file=" + Server.UrlEncode(CleanFileName) + "&res=" + DDLResolutions.SelectedValue.ToString
+        ImageMain.Src = "PicScaler.aspx?Album=" + Server.UrlEncode(Request.QueryString(0).ToString) + "&file=" + Server.UrlEncode(CleanFileName) + "&res=" + DDLResolutions.SelectedValue
 
     End Sub
 

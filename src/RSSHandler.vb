@@ -16,10 +16,10 @@ Public Class RSSHandler
             dataUnit = New DataSet
             dataUnit.ReadXmlSchema(System.Web.HttpContext.Current.Request.PhysicalApplicationPath + "/config/blog.xsd")
             dataUnit.ReadXml(System.Web.HttpContext.Current.Request.PhysicalApplicationPath + "/config/blog.config")
-            strOutput = "<?xml version=""1.0"" encoding=""utf-8"" ?><rss version=""2.0""><channel><title>" + siteName.Title + "</title><link>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME").ToString & System.Web.HttpContext.Current.Request.ApplicationPath.ToString & "</link><description>" + siteName.Description + "</description><language>" + siteName.RSSLanguage + "</language><pubDate>" & DateTime.Now.ToString("ddd, d MMM yyyy HH:mm:ss zz00") & "</pubDate><generator>IXRORA Personal Site BETA Version: " + v.GetVersion + "</generator><docs>http://blogs.law.harvard.edu/tech/rss</docs><ttl>60</ttl>"
+            strOutput = "<?xml version=""1.0"" encoding=""utf-8"" ?><rss version=""2.0""><channel><title>" + siteName.Title + "</title><link>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME") & System.Web.HttpContext.Current.Request.ApplicationPath & "</link><description>" + siteName.Description + "</description><language>" + siteName.RSSLanguage + "</language><pubDate>" & DateTime.Now.ToString("ddd, d MMM yyyy HH:mm:ss zz00") & "</pubDate><generator>IXRORA Personal Site BETA Version: " + v.GetVersion + "</generator><docs>http://blogs.law.harvard.edu/tech/rss</docs><ttl>60</ttl>"
             For Each mainrow In dataUnit.Tables(0).Select("", "Time DESC")
                 If counter <= 10 Then
-                    strOutput = strOutput & "<item><title>" & HttpUtility.HtmlEncode(mainrow(3).ToString) & "</title><link>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME").ToString & System.Web.HttpContext.Current.Request.ApplicationPath.ToString & "/?blogid=" & mainrow(0) & "</link><description><![CDATA[" & BlogDescShrink(CStr(mainrow(4))) & "]]></description><comments>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME").ToString & System.Web.HttpContext.Current.Request.ApplicationPath.ToString & "/blogcomments.aspx?blogid=" & mainrow(0) & "</comments><pubDate>" & BlogDate(CStr(mainrow(1))) & "</pubDate></item>"
+                    strOutput = strOutput & "<item><title>" & HttpUtility.HtmlEncode(mainrow(3).ToString) & "</title><link>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME") & System.Web.HttpContext.Current.Request.ApplicationPath & "/?blogid=" & mainrow(0) & "</link><description><![CDATA[" & BlogDescShrink(CStr(mainrow(4))) & "]]></description><comments>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME") & System.Web.HttpContext.Current.Request.ApplicationPath & "/blogcomments.aspx?blogid=" & mainrow(0) & "</comments><pubDate>" & BlogDate(CStr(mainrow(1))) & "</pubDate></item>"
                 End If
                 counter = counter + 1
             Next
@@ -27,7 +27,7 @@ Public Class RSSHandler
             context.Response.ContentType = "application/xml"
             context.Response.Write(strOutput)
         Catch myDataException As DataException
-            context.Response.Write(myDataException.Message.ToString)
+            context.Response.Write(myDataException.Message)
         Finally
             If Not dataUnit Is Nothing Then dataUnit.Dispose()
         End Try

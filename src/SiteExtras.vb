@@ -13,7 +13,7 @@ Public Class SiteExtras
         If UpDate.Exists = True Then
             CleanImageDatabases(Album, Image)
             UpDate.Delete()
-            Return CInt(0)
+            Return "0"
         End If
         Return "File Does NOT Exsist"
     End Function

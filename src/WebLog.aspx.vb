@@ -160,7 +160,7 @@ Public Class WebLog
                 lblArticles.Text += TempText
             Next
         Catch SQLE As DataException
-            lblArticles.Text = "<strong>Articles unable to load.</strong><br />" & SQLE.Message().ToString()
+            lblArticles.Text = "<strong>Articles unable to load.</strong><br />" & SQLE.Message
         End Try
     End Sub
 

@@ -80,7 +80,7 @@ Public Class AdminNews
             lblError.Visible = True
             lblError.Text = "<br />" & "Your Blog Entry Posted Successfully!"
         Catch ex As DataException
-            lblError.Text = "<br />" & ex.Message.ToString()
+            lblError.Text = "<br />" & ex.Message
             lblError.Visible = True
         End Try
     End Sub
@@ -98,7 +98,7 @@ Public Class AdminNews
                 lblEditLinks.Text &= "<tr><td nowrap='nowrap'><a href=blog.aspx?a=edit&id=" & dr(0) & ">" & dr(3) & "</a></td><td>" & dr(2) & "</td><td nowrap='nowrap'>" & dr(1) & "</td>"
             Next
         Catch ex As DataException
-            lblError.Text = "<br />" & ex.Message.ToString()
+            lblError.Text = "<br />" & ex.Message
         End Try
     End Sub
 
@@ -118,7 +118,7 @@ Public Class AdminNews
             PanelEdit.Visible = False
             PanelEditText.Visible = True
         Catch ex As DataException
-            lblError.Text = "<br />" & ex.Message.ToString()
+            lblError.Text = "<br />" & ex.Message
         End Try
     End Sub
 
@@ -141,7 +141,7 @@ Public Class AdminNews
                 End If
             Next
         Catch ex As DataException
-            lblError.Text = "<br />" & ex.Message.ToString()
+            lblError.Text = "<br />" & ex.Message
         End Try
     End Sub
 
@@ -162,7 +162,7 @@ Public Class AdminNews
             CleanBlogComments(Request.QueryString(1))
             Response.Redirect("blog.aspx")
         Catch ex As DataException
-            lblError.Text = "<br />" & ex.Message.ToString()
+            lblError.Text = "<br />" & ex.Message
         End Try
     End Sub
 
@@ -237,7 +237,7 @@ Public Class AdminNews
             xmldelete.AcceptChanges()
             xmldelete.WriteXml(Server.MapPath("../config/blogcomments.config"))
         Catch ex As DataException
-            lblError.Text = "<br />" & ex.Message.ToString()
+            lblError.Text = "<br />" & ex.Message
         Finally
             If Not xmldelete Is Nothing Then
                 xmldelete.Dispose()

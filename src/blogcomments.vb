@@ -109,7 +109,7 @@ Public Class blogcomments
                 counter = counter + 1
             Next
         Catch myDataException As DataException
-            lblError.Text = myDataException.Message.ToString
+            lblError.Text = myDataException.Message
         Finally
             If Not dataUnit Is Nothing Then dataUnit.Dispose()
         End Try
@@ -146,7 +146,7 @@ Public Class blogcomments
             TxtComment.Text = vbNullString
 
         Catch myDataException As DataException
-            lblError.Text = myDataException.Message.ToString
+            lblError.Text = myDataException.Message
         Finally
             If Not dataUnit Is Nothing Then dataUnit.Dispose()
             System.Threading.Monitor.Exit(CommentsLock)

@@ -39,14 +39,14 @@ Partial Class config
         confDS.ReadXml(Server.MapPath("../config/ps_config.config"))
         Dim confDT As DataTable
         confDT = confDS.Tables("Option")
-        confDT.Rows(0).Item(1) = DDLAntiLeech.SelectedValue.ToString
-        confDT.Rows(1).Item(1) = DDLTimeStamp.SelectedValue.ToString
-        confDT.Rows(2).Item(1) = DDLThumbLock.SelectedValue.ToString
+        confDT.Rows(0).Item(1) = DDLAntiLeech.SelectedValue
+        confDT.Rows(1).Item(1) = DDLTimeStamp.SelectedValue
+        confDT.Rows(2).Item(1) = DDLThumbLock.SelectedValue
         confDT.Rows(3).Item(1) = TxtSiteTitle.Text
         confDT.Rows(4).Item(1) = TxtSiteDesc.Text
         confDT.Rows(5).Item(1) = TxtPreviewChars.Text
-        confDT.Rows(6).Item(1) = DDLDefaultRes.SelectedValue.ToString
-        confDT.Rows(7).Item(1) = DDLLanguage.SelectedValue.ToString
+        confDT.Rows(6).Item(1) = DDLDefaultRes.SelectedValue
+        confDT.Rows(7).Item(1) = DDLLanguage.SelectedValue
         confDT = Nothing
         confDS.AcceptChanges()
         confDS.WriteXml(Server.MapPath("../config/ps_config.config"))

@@ -41,7 +41,7 @@ Public Class imagecomment
         Dim Details As New ImageComments
         Try
             lblDetails.Text = Details.ImgDetails(Request.QueryString("file").ToString, Request.QueryString("Album").ToString)
-            HLOrigImg.NavigateUrl = "picview.aspx" + Request.Url.Query.ToString
+            HLOrigImg.NavigateUrl = "picview.aspx" + Request.Url.Query
         Finally
             Details = Nothing
         End Try
@@ -86,12 +86,12 @@ Public Class imagecomment
 
             Drow = ps_image.Tables("Image").NewRow
 
-            Drow(1) = (Request.QueryString("album").ToString)
-            Drow(2) = (Request.QueryString("file").ToString)
-            Drow(3) = (Me.DDLRating.SelectedValue.ToString)
-            Drow(4) = (Me.TBName.Text.ToString)
-            Drow(5) = (DateTime.Now.ToString)
-            Drow(6) = (Me.TBComment.Text.ToString)
+            Drow(1) = Request.QueryString("album").ToString
+            Drow(2) = Request.QueryString("file").ToString
+            Drow(3) = Me.DDLRating.SelectedValue
+            Drow(4) = Me.TBName.Text
+            Drow(5) = DateTime.Now.ToString
+            Drow(6) = Me.TBComment.Text
             ps_image.Tables("Image").Rows.Add(Drow)
             ps_image.AcceptChanges()
             ps_image.WriteXml(Server.MapPath("./config/imagecomments.config"))
@@ -104,7 +104,7 @@ Public Class imagecomment
             LBViewComments.Visible = True
 
         Catch ex As System.Data.DataException
-            Response.Write(ex.Message.ToString)
+            Response.Write(ex.Message)
         Finally
             If ps_image Is Nothing = False Then
                 ps_image.Dispose()
@@ -115,8 +115,7 @@ Public Class imagecomment
 
 
     Public Sub ShowComment()
-        Dim temps() As String
-        ReDim temps(7)
+        Dim temps(7) As String
         Dim dsCfg As New DataSet
         Dim dr As DataRow
 
@@ -148,13 +147,13 @@ Public Class imagecomment
         drs = dsCfg.Tables("Image").Select("FileName='" & Replace(Request.QueryString("file").ToString, "'", "''") & "' AND Album='" & Replace(Request.QueryString("Album").ToString, "'", "''") & "'")
         For Each dr In drs
             sReturn = sReturn & listing
-            sReturn = Regex.Replace(sReturn, temps(0).ToString, EncodeField(dr.Item(5)))
-            sReturn = Regex.Replace(sReturn, temps(1).ToString, EncodeField(dr.Item(4)))
-            sReturn = Regex.Replace(sReturn, temps(2).ToString, EncodeField(dr.Item(3)))
-            sReturn = Regex.Replace(sReturn, temps(3).ToString, EncodeField(dr.Item(6)))
-            sReturn = Regex.Replace(sReturn, temps(4).ToString, "#")
-            sReturn = Regex.Replace(sReturn, temps(5).ToString, "<")
-            sReturn = Regex.Replace(sReturn, temps(6).ToString, ">")
+            sReturn = Regex.Replace(sReturn, temps(0), EncodeField(dr.Item(5)))
+            sReturn = Regex.Replace(sReturn, temps(1), EncodeField(dr.Item(4)))
+            sReturn = Regex.Replace(sReturn, temps(2), EncodeField(dr.Item(3)))
+            sReturn = Regex.Replace(sReturn, temps(3), EncodeField(dr.Item(6)))
+            sReturn = Regex.Replace(sReturn, temps(4), "#")
+            sReturn = Regex.Replace(sReturn, temps(5), "<")
+            sReturn = Regex.Replace(sReturn, temps(6), ">")
         Next
 
         Me.LblMessageView.Visible = True

@@ -79,7 +79,7 @@ Partial Class proProfileImage
             End If
         Catch Ex As DataException
             lblError.Visible = True
-            lblError.Text = "Error Occured: " & Ex.Message.ToString
+            lblError.Text = "Error Occured: " & Ex.Message
         Finally
             DS.Dispose()
         End Try
@@ -123,7 +123,7 @@ Partial Class proProfileImage
             lblError.Text = "Changes Successful"
         Catch Ex As DataException
             lblError.Visible = True
-            lblError.Text = "Error Occured: " & Ex.Message.ToString
+            lblError.Text = "Error Occured: " & Ex.Message
         Finally
             DS.Dispose()
             System.Threading.Monitor.Exit(UsersLock)

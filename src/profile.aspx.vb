@@ -87,7 +87,7 @@ Public Class Profile
         Catch SQLE As DataException
             PanelProfile.Visible = False
             lblError.Visible = True
-            lblError.Text = "Error Occured: " & SQLE.Message().ToString()
+            lblError.Text = "Error Occured: " & SQLE.Message
         Finally
             If Not DS Is Nothing Then DS.Dispose()
         End Try
