@@ -6,19 +6,19 @@ Public Class SiteDetails
         Dim psData As New DataSet
         psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
         psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
-        Dim foundRows As DataRow() = PSData.Tables("Option").Select("Name='Title'")
+        Dim foundRows As DataRow() = psData.Tables("Option").Select("Name='Title'")
         Dim rwID As DataRow
         Dim OutPut As String
         For Each rwID In foundRows
-            Output = rwID("Value")
+            OutPut = rwID("Value")
         Next
-        If Not PSData Is Nothing Then
-            PSData.Dispose()
-            PSData = Nothing
+        If Not psData Is Nothing Then
+            psData.Dispose()
+            psData = Nothing
         End If
         foundRows = Nothing
         rwID = Nothing
-        Return Output
+        Return OutPut
     End Function
 
 
@@ -26,19 +26,19 @@ Public Class SiteDetails
         Dim psData As New DataSet
         psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
         psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
-        Dim foundRows As DataRow() = PSData.Tables("Option").Select("Name='Description'")
+        Dim foundRows As DataRow() = psData.Tables("Option").Select("Name='Description'")
         Dim rwID As DataRow
         Dim OutPut As String
         For Each rwID In foundRows
-            Output = rwID("Value")
+            OutPut = rwID("Value")
         Next
-        If Not PSData Is Nothing Then
-            PSData.Dispose()
-            PSData = Nothing
+        If Not psData Is Nothing Then
+            psData.Dispose()
+            psData = Nothing
         End If
         foundRows = Nothing
         rwID = Nothing
-        Return Output
+        Return OutPut
     End Function
 
 
@@ -46,19 +46,19 @@ Public Class SiteDetails
         Dim psData As New DataSet
         psData.ReadXmlSchema(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.xsd")
         psData.ReadXml(HttpContext.Current.Request.PhysicalApplicationPath & "/config/ps_config.config")
-        Dim foundRows As DataRow() = PSData.Tables("Option").Select("Name='RSSLanguage'")
+        Dim foundRows As DataRow() = psData.Tables("Option").Select("Name='RSSLanguage'")
         Dim rwID As DataRow
         Dim OutPut As String
         For Each rwID In foundRows
-            Output = rwID("Value")
+            OutPut = rwID("Value")
         Next
-        If Not PSData Is Nothing Then
-            PSData.Dispose()
-            PSData = Nothing
+        If Not psData Is Nothing Then
+            psData.Dispose()
+            psData = Nothing
         End If
         foundRows = Nothing
         rwID = Nothing
-        Return Output
+        Return OutPut
     End Function
 
 End Class
