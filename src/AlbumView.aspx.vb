@@ -53,7 +53,7 @@ Public Class view
     End Sub
 
     Sub Load_Index()
-        Dim vPath As String
+        Dim AlbumQuery As String
 
         Dim ds As New DataSet
         ds.ReadXmlSchema(Server.MapPath("./config/ps_config.xsd"))
@@ -61,9 +61,9 @@ Public Class view
         Dim photoalbums As DataRow()
         photoalbums = ds.Tables("PhotoAlbum").Select("", "Name ASC")
         For Each Album_Item As DataRow In photoalbums
-            vPath = Album_Item.Item(0)
-            vPath = vPath.Replace(" ", "+")
-            lblAlbumListHTML.Text += "<a href=AlbumView.aspx?Album=" + vPath & ">" & Album_Item.Item(0) & " - " & Album_Item.Item(1) & "</a><br />"
+            AlbumQuery = Album_Item.Item(0)
+            AlbumQuery = AlbumQuery.Replace(" ", "+")
+            lblAlbumListHTML.Text += "<a href=AlbumView.aspx?Album=" + AlbumQuery & ">" & Album_Item.Item(0) & " - " & Album_Item.Item(1) & "</a><br />"
         Next
         If Not (ds Is Nothing) Then ds.Dispose()
     End Sub
@@ -112,21 +112,21 @@ Public Class view
 
         For Each file_Properties As FileInfo In Files
             If Counter1 > PageStart And Counter1 < PageStart + 21 Then
-                Dim folder_Name As String = file_Properties.Extension.ToLower     'gets file extension for check (in lower case)
-                Dim Folderresult As Boolean = False
-                Select Case folder_Name                                 'compares the extension aquired with the if conditions specified in the IF clauses.
+                Dim file_Extension As String = file_Properties.Extension.ToLower     'gets file extension for check (in lower case)
+                Dim IsPicture As Boolean = False
+                Select Case file_Extension                                 'compares the extension aquired with the if conditions specified in the IF clauses.
                     Case ".jpg"
-                        Folderresult = True
+                        IsPicture = True
                     Case ".jpeg"
-                        Folderresult = True
+                        IsPicture = True
                     Case ".gif"
-                        Folderresult = True
+                        IsPicture = True
                     Case ".png"
-                        Folderresult = True
+                        IsPicture = True
                     Case ".bmp"
-                        Folderresult = True
+                        IsPicture = True
                 End Select
-                If Folderresult = True Then                                         'if the extension is valid then the space to show the thumbnail is printed as well as the thumbnail image and link to fullsize image.
+                If IsPicture = True Then                                         'if the extension is valid then the space to show the thumbnail is printed as well as the thumbnail image and link to fullsize image.
                     lblAlbumThumbHTML.Text = lblAlbumThumbHTML.Text & "<a href='picview.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(file_Properties.Name) & "'><img src='PicScaler.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(file_Properties.Name) & "&res=85' alt='" & Server.HtmlEncode(file_Properties.Name) & "'></a>&nbsp"
                     If Rowcount = 5 Then                                            'prints a line break every time 5 pics have been displayed to stop the page from stretching too much. 
                         lblAlbumThumbHTML.Text = lblAlbumThumbHTML.Text & "<br />"
@@ -135,8 +135,8 @@ Public Class view
                     Rowcount = Rowcount + 1
                 End If
             End If
-            Dim CounterFolderName As String = file_Properties.Extension.ToLower
-            Select Case CounterFolderName                           'compares the extension aquired with the if conditions specified in the IF clauses.
+            Dim CounterExtension As String = file_Properties.Extension.ToLower
+            Select Case CounterExtension                           'compares the extension aquired with the if conditions specified in the IF clauses.
                 Case ".jpg"
                     PictureCount = PictureCount + 1
                 Case ".jpeg"

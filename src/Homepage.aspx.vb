@@ -54,7 +54,7 @@ Public Class Homepage
     End Sub
 
     Private Sub Load_Blogs()
-        Dim SQL, Template, Strip As String
+        Dim EntryHTML, Template, Strip As String
         Dim BlogEx As New BlogExtras
         Dim MaxLen As Double
         Dim Pattern(10) As String
@@ -62,7 +62,7 @@ Public Class Homepage
         Dim ds, ds2 As DataSet
         Dim dr() As DataRow
         Dim CurrentRecordCount As Integer
-        Dim CurrentModulus As Integer
+        Dim RowNumber As Integer
         Try
 
             ds = New DataSet
@@ -111,7 +111,7 @@ Public Class Homepage
             CurrentRecordCount = ds2.Tables(0).Rows.Count
             Dim intI As Integer = 0
 
-            For CurrentModulus = 0 To ds2.Tables(0).Rows.Count - 1
+            For RowNumber = 0 To ds2.Tables(0).Rows.Count - 1
                 CurrentRecordCount -= 1
                 ' Column 4 is the entry text, 1 the post date, 2 the poster's user name and 3 the
                 ' subject. These positions follow the column order in blog.xsd.
@@ -123,35 +123,35 @@ Public Class Homepage
                     Strip += "..."
                 End If
 
-                SQL = Template
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(0), BlogEx.GetDisplayName(ds2.Tables(0).Rows(CurrentRecordCount).Item(2)))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(1), ds2.Tables(0).Rows(CurrentRecordCount).Item(3))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(2), ds2.Tables(0).Rows(CurrentRecordCount).Item(1))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(3), Strip)
+                EntryHTML = Template
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(0), BlogEx.GetDisplayName(ds2.Tables(0).Rows(CurrentRecordCount).Item(2)))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(1), ds2.Tables(0).Rows(CurrentRecordCount).Item(3))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(2), ds2.Tables(0).Rows(CurrentRecordCount).Item(1))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(3), Strip)
                 ' This runs after the entry fields are inserted, so square brackets in both the
                 ' template and the entry text become HTML tags.
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(4), "<")
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(5), ">")
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(6), "<br />")
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(4), "<")
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(5), ">")
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(6), "<br />")
                 ' Val gives 0 for a non-numeric ID.
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(7), "?BlogID=" & Val(ds2.Tables(0).Rows(CurrentRecordCount)("ID")))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(8), BlogEx.CommCount(Val(ds2.Tables(0).Rows(CurrentRecordCount)("ID"))).ToString)
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(9), "blogcomments.aspx?BlogID=" & Val(ds2.Tables(0).Rows(CurrentRecordCount)("ID")))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(10), ds2.Tables(0).Rows(CurrentRecordCount).Item(2))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(7), "?BlogID=" & Val(ds2.Tables(0).Rows(CurrentRecordCount)("ID")))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(8), BlogEx.CommCount(Val(ds2.Tables(0).Rows(CurrentRecordCount)("ID"))).ToString)
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(9), "blogcomments.aspx?BlogID=" & Val(ds2.Tables(0).Rows(CurrentRecordCount)("ID")))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(10), ds2.Tables(0).Rows(CurrentRecordCount).Item(2))
 
-                lblnews.Text += SQL
+                lblnews.Text += EntryHTML
 
                 intI += 1
                 ' The loop stops after six entries. With 10 rows, rows 9 down to 4 are shown. Exit
                 ' Sub still runs the Finally block.
                 If intI > 5 Then Exit Sub
-            Next CurrentModulus
+            Next RowNumber
 
         Catch ex As DataException
             ' This replaces any previews already appended.
             lblnews.Text = "<strong>Web Log unable to load.</strong><br />" & ex.Message
         Finally
-            SQL = Nothing
+            EntryHTML = Nothing
             Template = Nothing
             ds = Nothing
             ds2 = Nothing
@@ -164,7 +164,7 @@ Public Class Homepage
         End Try
     End Sub
     Public Sub Load_BlogEntry()
-        Dim SQL, Template As String
+        Dim EntryHTML, Template As String
         Dim BlogEx As New BlogExtras
         Dim Pattern(9) As String
         Dim iRow As DataRow
@@ -207,19 +207,19 @@ Public Class Homepage
             ' text, and no match leaves the label empty.
             dr = ds2.Tables("Blog").Select("ID='" & Val(Request.QueryString("BlogID").ToString) & "'")
             For Each iRow In dr
-                SQL = Template
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(0), BlogEx.GetDisplayName(iRow.Item(2)))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(1), iRow.Item(3))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(2), iRow.Item(1))
+                EntryHTML = Template
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(0), BlogEx.GetDisplayName(iRow.Item(2)))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(1), iRow.Item(3))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(2), iRow.Item(1))
                 ' The full text is used here, not shortened, and this template has no #ReadURL#.
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(3), iRow.Item(4))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(4), "<")
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(5), ">")
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(6), "<br />")
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(7), BlogEx.CommCount(Val(iRow.Item("ID"))).ToString)
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(8), "blogcomments.aspx?BlogID=" & Val(iRow.Item("ID")))
-                SQL = System.Text.RegularExpressions.Regex.Replace(SQL, Pattern(9), iRow.Item(2))
-                lblArticleFull.Text += SQL
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(3), iRow.Item(4))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(4), "<")
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(5), ">")
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(6), "<br />")
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(7), BlogEx.CommCount(Val(iRow.Item("ID"))).ToString)
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(8), "blogcomments.aspx?BlogID=" & Val(iRow.Item("ID")))
+                EntryHTML = System.Text.RegularExpressions.Regex.Replace(EntryHTML, Pattern(9), iRow.Item(2))
+                lblArticleFull.Text += EntryHTML
             Next
 
         Catch ex As DataException

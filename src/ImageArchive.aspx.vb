@@ -42,7 +42,7 @@ Public Class ImageArchive
     End Sub
     Sub LoadTitle()
         Dim siteInfo As New SiteDetails
-        Response.Write(siteInfo.title)
+        Response.Write(siteInfo.Title)
         siteInfo = Nothing
     End Sub
 
@@ -118,14 +118,12 @@ Public Class ImageArchive
 
     End Sub
     Sub LoadArchiveDate()
-        Dim sDate As String
-        Dim sDate2 As String
+        Dim sHTML As String
+        Dim sAlbum As String
         Dim dscfg As DataSet
         Dim rowA As DataRow
         Dim rowsAls() As DataRow
         Dim imgTTL As Double
-        Dim qdate As String
-        qdate = Trim(Request.QueryString("date"))
         Try
             dscfg = New DataSet
             dscfg.ReadXmlSchema(Server.MapPath("config/ps_config.xsd"))
@@ -135,16 +133,16 @@ Public Class ImageArchive
             For Each rowA In rowsAls
                 imgTTL = ImageDailyCount(Trim(Request.QueryString("date")), rowA(0))
                 If Not imgTTL = Nothing Then
-                    sDate2 = (rowA(0))
-                    sDate2 = sDate2.Replace(" ", "+")
-                    sDate = sDate & "<p><strong>" & rowA(0) & "</strong><br />"
+                    sAlbum = rowA(0)
+                    sAlbum = sAlbum.Replace(" ", "+")
+                    sHTML = sHTML & "<p><strong>" & rowA(0) & "</strong><br />"
 
-                    sDate = sDate & "<a href='ImageArchive.aspx?Album=" & sDate2 & "&Date=" & Trim(Request.QueryString("date")) & "'>" & imgTTL & " Images Viewable</a>"
+                    sHTML = sHTML & "<a href='ImageArchive.aspx?Album=" & sAlbum & "&Date=" & Trim(Request.QueryString("date")) & "'>" & imgTTL & " Images Viewable</a>"
                 End If
-                sDate = sDate & "</p>"
+                sHTML = sHTML & "</p>"
             Next
 
-            Me.lblArchivePrint.Text = sDate
+            Me.lblArchivePrint.Text = sHTML
         Catch ex As Exception
             Throw
         End Try
@@ -153,14 +151,14 @@ Public Class ImageArchive
     End Sub
     Sub LoadAlbumArchiveDate()
 
-        Dim sDate As String
+        Dim sHTML As String
         Dim dsAlbums As DataSet
         Dim di As DirectoryInfo
         Dim aryfi() As FileInfo
         Dim fi As FileInfo
         Dim counter As Double
         Dim position As Double
-        Dim screen As Double
+        Dim imgCount As Double
         Dim qdate As String = Trim(Request.QueryString("date"))
         Dim start As Double
         Dim pageNum As Double
@@ -184,7 +182,7 @@ Public Class ImageArchive
             dsAlbums.ReadXmlSchema(Server.MapPath("config/ps_config.xsd"))
             dsAlbums.ReadXml(Server.MapPath("config/ps_config.config"))
             rowsAls = dsAlbums.Tables("PhotoAlbum").Select("Name='" & Replace(Request.QueryString("Album"), "'", "''") & "'")
-            sDate = sDate & "<p><strong>" & Server.HtmlEncode(Request.QueryString("Album")) & "</strong><br />"
+            sHTML = sHTML & "<p><strong>" & Server.HtmlEncode(Request.QueryString("Album")) & "</strong><br />"
             For Each rowa In rowsAls
                 di = New System.IO.DirectoryInfo(Server.MapPath(rowa(2)))
                 aryfi = di.GetFiles("*.*")
@@ -196,7 +194,7 @@ Public Class ImageArchive
                         sDate2 = fi.CreationTime
                         If sDate2.ToShortDateString = qdate Then
                             filenames.Add(fi.Name)
-                            screen = screen + 1
+                            imgCount = imgCount + 1
 
                         End If
                     End If
@@ -208,22 +206,22 @@ Public Class ImageArchive
             counter = 0
             For Each imgFile In filenames
                 If position > start And position < start + 21 Then
-                    sDate = sDate & "<a href='picview.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(imgFile) & "'>" & "<img src='PicScaler.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(imgFile) & "&res=85' alt='" & Server.HtmlEncode(imgFile) & "'></a> "
+                    sHTML = sHTML & "<a href='picview.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(imgFile) & "'>" & "<img src='PicScaler.aspx?Album=" & Server.UrlEncode(Request.QueryString("Album")) & "&file=" & Server.UrlEncode(imgFile) & "&res=85' alt='" & Server.HtmlEncode(imgFile) & "'></a> "
                     counter = counter + 1
                     If counter = 5 Then
-                        sDate = sDate & "<br />"
+                        sHTML = sHTML & "<br />"
                         counter = 0
                     End If
                 End If
                 position = position + 1
             Next
-            If screen = 0 Then
-                sDate = sDate & "No images added to this album on the selected date."
+            If imgCount = 0 Then
+                sHTML = sHTML & "No images added to this album on the selected date."
             End If
 
-            sDate = sDate & "</p>"
-            Me.lblArchivePrint.Text = sDate
-            Me.lblArchivePrint.Text = Me.lblArchivePrint.Text & Site.PrintPages(screen, Request.QueryString("album").ToString, pageNum, "ImageArchive.aspx", Trim(Request.QueryString("date")))
+            sHTML = sHTML & "</p>"
+            Me.lblArchivePrint.Text = sHTML
+            Me.lblArchivePrint.Text = Me.lblArchivePrint.Text & Site.PrintPages(imgCount, Request.QueryString("album").ToString, pageNum, "ImageArchive.aspx", Trim(Request.QueryString("date")))
         Finally
             If dsAlbums Is Nothing = False Then
                 dsAlbums.Dispose()

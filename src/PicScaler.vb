@@ -18,11 +18,11 @@ Public Class PicScaler
         Dim DefaultPicRes As Int16
         Dim PicHeight As Int16
 
-        Dim LoadPic3 As System.Drawing.Bitmap
+        Dim LoadPic As System.Drawing.Bitmap
         Dim ThumbnailPic As System.Drawing.Bitmap
         Dim FromImage As System.Drawing.Graphics
         Dim PicPath As String
-        Dim VertScale As Double
+        Dim PicScale As Double
         Dim myCallback As Image.GetThumbnailImageAbort
 
         Dim dataUnit2 As DataSet
@@ -74,10 +74,10 @@ Public Class PicScaler
                         'Sure lets show the pic then.
                     Else
                         'different server
-                        LoadPic3 = Bitmap.FromFile(context.Server.MapPath("./photos/leech.jpg"))
+                        LoadPic = Bitmap.FromFile(context.Server.MapPath("./photos/leech.jpg"))
                         context.Response.ContentType = "image/jpeg"
-                        LoadPic3.Save(context.Response.OutputStream, ImageFormat.Jpeg)
-                        LoadPic3.Dispose()
+                        LoadPic.Save(context.Response.OutputStream, ImageFormat.Jpeg)
+                        LoadPic.Dispose()
                         'outy
                         Exit Sub
                     End If
@@ -102,34 +102,34 @@ Public Class PicScaler
                 PicPath = mainrow(2)
             Next
             'load image.
-            LoadPic3 = Image.FromFile(ResolveAlbumFile(context, PicPath, context.Request.QueryString.Item(1)))
+            LoadPic = Image.FromFile(ResolveAlbumFile(context, PicPath, context.Request.QueryString.Item(1)))
 
             If Not context.Request.QueryString("res") Is Nothing Then
                 If Val(context.Request.QueryString("res").ToString) <= 1600 And Val(context.Request.QueryString("res").ToString) >= 50 Then
                     DefaultPicRes = Val(context.Request.QueryString("res"))
                 End If
             End If
-            If Not LoadPic3.Width <= DefaultPicRes Then
+            If Not LoadPic.Width <= DefaultPicRes Then
                 'Resample to default resolution.
-                VertScale = LoadPic3.Width / DefaultPicRes
-                DefaultPicRes = LoadPic3.Width / VertScale
-                PicHeight = LoadPic3.Height / VertScale
+                PicScale = LoadPic.Width / DefaultPicRes
+                DefaultPicRes = LoadPic.Width / PicScale
+                PicHeight = LoadPic.Height / PicScale
             Else
                 'keep setting as is.
-                DefaultPicRes = LoadPic3.Width
-                PicHeight = LoadPic3.Height
+                DefaultPicRes = LoadPic.Width
+                PicHeight = LoadPic.Height
             End If
             'Generate thumbnail if the DefaultPicRes <= 100
             If DefaultPicRes <= 100 Then
                 'Generate thumbnail
                 If CustomThumb Then
-                    ThumbnailPic = LoadPic3.GetThumbnailImage(DefaultPicRes, DefaultPicRes, myCallback, IntPtr.Zero)
+                    ThumbnailPic = LoadPic.GetThumbnailImage(DefaultPicRes, DefaultPicRes, myCallback, IntPtr.Zero)
                 Else
-                    ThumbnailPic = LoadPic3.GetThumbnailImage(DefaultPicRes, PicHeight, myCallback, IntPtr.Zero)
+                    ThumbnailPic = LoadPic.GetThumbnailImage(DefaultPicRes, PicHeight, myCallback, IntPtr.Zero)
                 End If
             Else
                 'Generate scaled picture.
-                ThumbnailPic = New Bitmap(LoadPic3, DefaultPicRes, PicHeight)
+                ThumbnailPic = New Bitmap(LoadPic, DefaultPicRes, PicHeight)
                 If ShowTimeStamp = True Then
                     'Time stamped pics.
                     FromImage = Graphics.FromImage(ThumbnailPic)
@@ -146,7 +146,7 @@ Public Class PicScaler
             If Not dataUnit2 Is Nothing Then dataUnit2.Dispose()
             If Not dataUnit Is Nothing Then dataUnit.Dispose()
             If Not Font1 Is Nothing Then Font1.Dispose()
-            If Not LoadPic3 Is Nothing Then LoadPic3.Dispose()
+            If Not LoadPic Is Nothing Then LoadPic.Dispose()
             If Not ThumbnailPic Is Nothing Then ThumbnailPic.Dispose()
             If Not FromImage Is Nothing Then FromImage.Dispose()
         End Try

@@ -62,9 +62,9 @@ Partial Public Class PicView
     End Sub
 
     Sub LoadTitle()
-        Dim Sitedetailas As New SiteDetails
-        Response.Write(Sitedetailas.Title)
-        Sitedetailas = Nothing
+        Dim SiteInfo As New SiteDetails
+        Response.Write(SiteInfo.Title)
+        SiteInfo = Nothing
     End Sub
 
     Sub ImageLoad()
@@ -120,7 +120,7 @@ Partial Public Class PicView
             Return
         End If
         Dim DescVars(7) As String
-        Dim ImgDate As String
+        Dim ImgName As String
 
         DescVars(0) = "#Name#"
         DescVars(1) = "#PostDate#"
@@ -136,14 +136,14 @@ Partial Public Class PicView
             If Not IsDBNull(DR.Item(2)) Then
                 If DR.Item(2) Is Nothing Then
                     'No nice name revert to filename
-                    ImgDate = DR.Item(1)
+                    ImgName = DR.Item(1)
                 Else
                     'Nice name use it
-                    ImgDate = DR.Item(2)
+                    ImgName = DR.Item(2)
                 End If
             Else
                 'Nice name not there, revert to filename
-                ImgDate = DR.Item(1)
+                ImgName = DR.Item(1)
             End If
 
             'Check for a listing of the image in the description file
@@ -162,7 +162,7 @@ Partial Public Class PicView
                     StrDetails = Regex.Replace(StrDetails, DescVars(4), "N/A")
                 End If
             End If
-            StrDetails = Regex.Replace(StrDetails, DescVars(0), ImgDate)
+            StrDetails = Regex.Replace(StrDetails, DescVars(0), ImgName)
             StrDetails = Regex.Replace(StrDetails, DescVars(1), DR.Item(3))
             StrDetails = Regex.Replace(StrDetails, DescVars(2), DR.Item(4))
             StrDetails = Regex.Replace(StrDetails, DescVars(5), Convert.ToString(DR.Item(7)))
@@ -180,7 +180,7 @@ Partial Public Class PicView
     End Sub
 
     Sub Load_Index()
-        Dim strX As Object
+        Dim AlbumQuery As Object
         Dim DR As DataRow
         Dim objDS As New Data.DataSet
 
@@ -191,9 +191,9 @@ Partial Public Class PicView
 
         lblAlbumListHTML.Text = Nothing
         For Each DR In DRs
-            strX = DR.Item(0)
-            strX = strX.Replace(" ", "+")
-            lblAlbumListHTML.Text += "<a href=AlbumView.aspx?Album=" & strX & ">" & DR.Item(1) & "</a><br />"
+            AlbumQuery = DR.Item(0)
+            AlbumQuery = AlbumQuery.Replace(" ", "+")
+            lblAlbumListHTML.Text += "<a href=AlbumView.aspx?Album=" & AlbumQuery & ">" & DR.Item(1) & "</a><br />"
         Next
 
         If Not objDS Is Nothing Then

@@ -10,13 +10,13 @@ Public Class RSSHandler
         Dim strOutput As String
         Dim mainrow As DataRow
 
-        Dim siteName As New SiteDetails
+        Dim siteInfo As New SiteDetails
         Dim v As New VersionInfo
         Try
             dataUnit = New DataSet
             dataUnit.ReadXmlSchema(System.Web.HttpContext.Current.Request.PhysicalApplicationPath + "/config/blog.xsd")
             dataUnit.ReadXml(System.Web.HttpContext.Current.Request.PhysicalApplicationPath + "/config/blog.config")
-            strOutput = "<?xml version=""1.0"" encoding=""utf-8"" ?><rss version=""2.0""><channel><title>" + siteName.Title + "</title><link>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME") & System.Web.HttpContext.Current.Request.ApplicationPath & "</link><description>" + siteName.Description + "</description><language>" + siteName.RSSLanguage + "</language><pubDate>" & DateTime.Now.ToString("ddd, d MMM yyyy HH:mm:ss zz00") & "</pubDate><generator>IXRORA Personal Site BETA Version: " + v.GetVersion + "</generator><docs>http://blogs.law.harvard.edu/tech/rss</docs><ttl>60</ttl>"
+            strOutput = "<?xml version=""1.0"" encoding=""utf-8"" ?><rss version=""2.0""><channel><title>" + siteInfo.Title + "</title><link>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME") & System.Web.HttpContext.Current.Request.ApplicationPath & "</link><description>" + siteInfo.Description + "</description><language>" + siteInfo.RSSLanguage + "</language><pubDate>" & DateTime.Now.ToString("ddd, d MMM yyyy HH:mm:ss zz00") & "</pubDate><generator>IXRORA Personal Site BETA Version: " + v.GetVersion + "</generator><docs>http://blogs.law.harvard.edu/tech/rss</docs><ttl>60</ttl>"
             For Each mainrow In dataUnit.Tables(0).Select("", "Time DESC")
                 If counter <= 10 Then
                     strOutput = strOutput & "<item><title>" & HttpUtility.HtmlEncode(mainrow(3).ToString) & "</title><link>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME") & System.Web.HttpContext.Current.Request.ApplicationPath & "/?blogid=" & mainrow(0) & "</link><description><![CDATA[" & BlogDescShrink(CStr(mainrow(4))) & "]]></description><comments>http://" & System.Web.HttpContext.Current.Request.ServerVariables("SERVER_NAME") & System.Web.HttpContext.Current.Request.ApplicationPath & "/blogcomments.aspx?blogid=" & mainrow(0) & "</comments><pubDate>" & BlogDate(CStr(mainrow(1))) & "</pubDate></item>"

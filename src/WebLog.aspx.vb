@@ -80,8 +80,8 @@ Public Class WebLog
         Dim DRResults, DRResults2 As DataRow()
         Dim ArticlePreMaxLength As Double
         Dim CText As String
-        Dim ReplaceText As New BlogExtras
-        Dim BlogText As String
+        Dim BlogEx As New BlogExtras
+        Dim Template As String
         Dim TempText As String
         Dim BlogSegments(10) As String
         Dim SegmentCounter As Int32
@@ -104,7 +104,7 @@ Public Class WebLog
                 Throw New Exception("Configuration Error")
             Else
                 For Each DR2 In DRResults
-                    BlogText = CStr(DR2(1))
+                    Template = CStr(DR2(1))
                 Next
             End If
 
@@ -143,8 +143,8 @@ Public Class WebLog
                 End If
 
                 'Start blog text modifications
-                TempText = BlogText
-                TempText = Regex.Replace(TempText, BlogSegments(0), ReplaceText.GetDisplayName(CStr(DR(2))))
+                TempText = Template
+                TempText = Regex.Replace(TempText, BlogSegments(0), BlogEx.GetDisplayName(CStr(DR(2))))
                 TempText = Regex.Replace(TempText, BlogSegments(1), DR(3))
                 TempText = Regex.Replace(TempText, BlogSegments(2), DR(1))
                 TempText = Regex.Replace(TempText, BlogSegments(3), CText)
@@ -152,15 +152,15 @@ Public Class WebLog
                 TempText = Regex.Replace(TempText, BlogSegments(5), ">")
                 TempText = Regex.Replace(TempText, BlogSegments(6), "<br />")
                 TempText = Regex.Replace(TempText, BlogSegments(7), "./?BlogID=" & Val(DR("ID")))
-                TempText = Regex.Replace(TempText, BlogSegments(8), ReplaceText.CommCount(Val(DR("ID"))).ToString)
+                TempText = Regex.Replace(TempText, BlogSegments(8), BlogEx.CommCount(Val(DR("ID"))).ToString)
                 TempText = Regex.Replace(TempText, BlogSegments(9), "blogcomments.aspx?BlogID=" & Val(DR("ID")))
                 TempText = Regex.Replace(TempText, BlogSegments(10), DR(2))
                 'End blog text specific Modifications
 
                 lblArticles.Text += TempText
             Next
-        Catch SQLE As DataException
-            lblArticles.Text = "<strong>Articles unable to load.</strong><br />" & SQLE.Message
+        Catch ex As DataException
+            lblArticles.Text = "<strong>Articles unable to load.</strong><br />" & ex.Message
         End Try
     End Sub
 

@@ -51,10 +51,10 @@ Public Class AdminNews
 #End Region
 
     Public Sub LoadTitle()
-        Dim news As SiteDetails
-        news = New SiteDetails
-        Response.Write(news.Title)
-        news = Nothing
+        Dim SiteInfo As SiteDetails
+        SiteInfo = New SiteDetails
+        Response.Write(SiteInfo.Title)
+        SiteInfo = Nothing
     End Sub
 
     Private Sub AddNews()

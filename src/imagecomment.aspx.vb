@@ -49,7 +49,7 @@ Public Class imagecomment
     End Sub
     Sub LoadTitle()
         Dim siteInfo As New SiteDetails
-        Response.Write(siteInfo.title)
+        Response.Write(siteInfo.Title)
         siteInfo = Nothing
     End Sub
 

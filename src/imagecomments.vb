@@ -25,10 +25,10 @@ Public Class ImageComments
         datLayout.ReadXmlSchema(HttpContext.Current.Server.MapPath("./config/imagedescriptions.xsd"))
         datLayout.ReadXml(HttpContext.Current.Server.MapPath("./config/imagedescriptions.config"))
         Dim ImageDesc As String
-        Dim tblSampleTable As DataTable
+        Dim tblDescTable As DataTable
         Dim foundRows2 As DataRow()
-        tblSampleTable = datLayout.Tables("Image")
-        foundRows2 = tblSampleTable.Select("FileName='" & Replace(FileName, "'", "''") & "' AND Album='" & Replace(Album, "'", "''") & "'")
+        tblDescTable = datLayout.Tables("Image")
+        foundRows2 = tblDescTable.Select("FileName='" & Replace(FileName, "'", "''") & "' AND Album='" & Replace(Album, "'", "''") & "'")
         If foundRows2.Length > 1 Then
             Throw New Exception("Configuration Error: ImageDescriptions.config")
         End If

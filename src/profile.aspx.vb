@@ -84,10 +84,10 @@ Public Class Profile
                 Next
             End If
 
-        Catch SQLE As DataException
+        Catch ex As DataException
             PanelProfile.Visible = False
             lblError.Visible = True
-            lblError.Text = "Error Occured: " & SQLE.Message
+            lblError.Text = "Error Occured: " & ex.Message
         Finally
             If Not DS Is Nothing Then DS.Dispose()
         End Try

@@ -99,17 +99,17 @@ Partial Class stats
         DS.ReadXmlSchema(Server.MapPath("../config/ps_config.xsd"))
         DS.ReadXml(Server.MapPath("../config/ps_config.config"))
         Dim matchCollect As DataRow()
-        Dim strAlbum As Double
+        Dim dblAlbums As Double
 
         matchCollect = DS.Tables("PhotoAlbum").Select()
-        strAlbum = matchCollect.Length
+        dblAlbums = matchCollect.Length
 
         Dim dirPhotoInfo As DirectoryInfo
         Dim filInfo As FileInfo
         Dim filInfoCollection() As FileInfo
         Dim strFileExt As String
-        Dim strImages As Double = 0
-        Dim strPicSize As Double = 0
+        Dim dblImages As Double = 0
+        Dim dblPicSize As Double = 0
 
         For Each DR In matchCollect
             dirPhotoInfo = New DirectoryInfo(Server.MapPath(DR(2)))
@@ -118,13 +118,13 @@ Partial Class stats
                 strFileExt = filInfo.Extension.ToLower
                 Select Case strFileExt
                     Case ".jpg", ".jpeg", ".gif", ".png", ".bmp"
-                        strPicSize = strPicSize + filInfo.Length
-                        strImages += 1
+                        dblPicSize = dblPicSize + filInfo.Length
+                        dblImages += 1
                 End Select
             Next
         Next
-        lblAlbumItem.Text = strAlbum & " Albums, " & strImages & " Photos"
-        lblAlbumSize.Text = FileSize(strPicSize)
+        lblAlbumItem.Text = dblAlbums & " Albums, " & dblImages & " Photos"
+        lblAlbumSize.Text = FileSize(dblPicSize)
         DS.Dispose()
         matchCollect = Nothing
         DR = Nothing
