@@ -70,7 +70,7 @@ Public Class ImageComments
         End If
 
         Dim UpDate As System.IO.FileInfo = New System.IO.FileInfo(HttpContext.Current.Server.MapPath(AlbumLoc & FileName))
-        Dim [cDate] As Date = UpDate.CreationTime
+        Dim CreatedDate As Date = UpDate.CreationTime
         Dim includes(6) As String
         includes(0) = "#ImageName#"
         includes(1) = "#ImageDate#"
@@ -80,7 +80,7 @@ Public Class ImageComments
         includes(5) = "\["
         includes(6) = "\]"
         Template = Regex.Replace(Template, includes(0), ImageDesc)
-        Template = Regex.Replace(Template, includes(1), [cDate].ToString)
+        Template = Regex.Replace(Template, includes(1), CreatedDate.ToString)
         Template = Regex.Replace(Template, includes(2), Count.ToString)
         Template = Regex.Replace(Template, includes(3), Sum.ToString)
         Template = Regex.Replace(Template, includes(4), AvgString)
