@@ -124,28 +124,24 @@ Public Class ImageArchive
         Dim rowA As DataRow
         Dim rowsAls() As DataRow
         Dim imgTTL As Double
-        Try
-            dscfg = New DataSet
-            dscfg.ReadXmlSchema(Server.MapPath("config/ps_config.xsd"))
-            dscfg.ReadXml(Server.MapPath("config/ps_config.config"))
-            rowsAls = dscfg.Tables("PhotoAlbum").Select("", "Name ASC")
+        dscfg = New DataSet
+        dscfg.ReadXmlSchema(Server.MapPath("config/ps_config.xsd"))
+        dscfg.ReadXml(Server.MapPath("config/ps_config.config"))
+        rowsAls = dscfg.Tables("PhotoAlbum").Select("", "Name ASC")
 
-            For Each rowA In rowsAls
-                imgTTL = ImageDailyCount(Trim(Request.QueryString("date")), rowA(0))
-                If Not imgTTL = Nothing Then
-                    sAlbum = rowA(0)
-                    sAlbum = sAlbum.Replace(" ", "+")
-                    sHTML = sHTML & "<p><strong>" & rowA(0) & "</strong><br />"
+        For Each rowA In rowsAls
+            imgTTL = ImageDailyCount(Trim(Request.QueryString("date")), rowA(0))
+            If Not imgTTL = Nothing Then
+                sAlbum = rowA(0)
+                sAlbum = sAlbum.Replace(" ", "+")
+                sHTML = sHTML & "<p><strong>" & rowA(0) & "</strong><br />"
 
-                    sHTML = sHTML & "<a href='ImageArchive.aspx?Album=" & sAlbum & "&Date=" & Trim(Request.QueryString("date")) & "'>" & imgTTL & " Images Viewable</a>"
-                End If
-                sHTML = sHTML & "</p>"
-            Next
+                sHTML = sHTML & "<a href='ImageArchive.aspx?Album=" & sAlbum & "&Date=" & Trim(Request.QueryString("date")) & "'>" & imgTTL & " Images Viewable</a>"
+            End If
+            sHTML = sHTML & "</p>"
+        Next
 
-            Me.lblArchivePrint.Text = sHTML
-        Catch ex As Exception
-            Throw
-        End Try
+        Me.lblArchivePrint.Text = sHTML
 
 
     End Sub
