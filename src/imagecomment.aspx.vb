@@ -147,10 +147,10 @@ Public Class imagecomment
         drs = dsCfg.Tables("Image").Select("FileName='" & Replace(Request.QueryString("file").ToString, "'", "''") & "' AND Album='" & Replace(Request.QueryString("Album").ToString, "'", "''") & "'")
         For Each dr In drs
             sReturn = sReturn & listing
-            sReturn = Regex.Replace(sReturn, temps(0), EncodeField(dr.Item(5)))
-            sReturn = Regex.Replace(sReturn, temps(1), EncodeField(dr.Item(4)))
-            sReturn = Regex.Replace(sReturn, temps(2), EncodeField(dr.Item(3)))
-            sReturn = Regex.Replace(sReturn, temps(3), EncodeField(dr.Item(6)))
+            sReturn = Regex.Replace(sReturn, temps(0), ImageComments.EncodeField(dr.Item(5)))
+            sReturn = Regex.Replace(sReturn, temps(1), ImageComments.EncodeField(dr.Item(4)))
+            sReturn = Regex.Replace(sReturn, temps(2), ImageComments.EncodeField(dr.Item(3)))
+            sReturn = Regex.Replace(sReturn, temps(3), ImageComments.EncodeField(dr.Item(6)))
             sReturn = Regex.Replace(sReturn, temps(4), "#")
             sReturn = Regex.Replace(sReturn, temps(5), "<")
             sReturn = Regex.Replace(sReturn, temps(6), ">")
@@ -164,8 +164,4 @@ Public Class imagecomment
             dsCfg.Dispose()
         End If
     End Sub
-
-    Private Function EncodeField(ByVal value As Object) As String
-        Return Server.HtmlEncode(Convert.ToString(value)).Replace("[", "&#91;").Replace("]", "&#93;")
-    End Function
 End Class

@@ -43,7 +43,7 @@ Public Class ImageComments
             Next
         End If
         If ImageDesc = Nothing Then
-            ImageDesc = HttpUtility.HtmlEncode(FileName).Replace("[", "&#91;").Replace("]", "&#93;")
+            ImageDesc = EncodeField(FileName)
         End If
         datLayout.Reset()
         Dim Sum, Count As Double
@@ -87,6 +87,11 @@ Public Class ImageComments
         Template = Regex.Replace(Template, includes(5), "<")
         Template = Regex.Replace(Template, includes(6), ">")
         Return Template
+    End Function
+
+    'HTML-encodes a value and keeps its square brackets as text, so templates don't turn them into tags
+    Public Shared Function EncodeField(ByVal value As Object) As String
+        Return HttpUtility.HtmlEncode(Convert.ToString(value)).Replace("[", "&#91;").Replace("]", "&#93;")
     End Function
 
 
